@@ -18,14 +18,14 @@ Module AddInManagment
     ''' <summary>
     ''' Type names are matched with case. An unknown name gives 0, so that type is never enabled.
     ''' </summary>
-    Private Function GetCoverageTypeMask(CoverageType As String) As SettingsMask
+    Private Function GetCoverageTypeMask(CoverageType As String) As SettingsFlag
         Select Case CoverageType
             Case "Assertion"
-                GetCoverageTypeMask = SettingsMask.AssertionCoverage
+                GetCoverageTypeMask = SettingsFlag.ASSERTION_COVERAGE
             Case "Branch", "Condition", "Expression", "FSM", "Toggle"
-                GetCoverageTypeMask = SettingsMask.CodeCoverage
+                GetCoverageTypeMask = SettingsFlag.CODE_COVERAGE
             Case "CoverGroup", "CoverPoint", "Cross", "Directive", "DU", "Instance", "Test"
-                GetCoverageTypeMask = SettingsMask.FunctionalCoverage
+                GetCoverageTypeMask = SettingsFlag.FUNCTIONAL_COVERAGE
             Case Else
                 GetCoverageTypeMask = 0
         End Select

@@ -36,7 +36,7 @@ Module ExportUCDB
         End If
         Dim ArgsStr As String = """" + exeFullName + """" + " -noautonumber -datafields " + Datafields + " -tagseparators , -root 0 -sectiontags Row -datatags Cell  -suppressnoformatwarn -rowcomments ""Section"" -verbose"
         ' xml2ucdb has default section tag ("!")(not mandatory) added silently... we want to create covitem testplan sections as well...
-        If (Settings And TestPlanSettingsEnum.xml2ucdb_create_covitems_testplan) <> 0 Then
+        If (Settings And SettingsFlag.CREATE_GENERIC_COVERAGEItem) <> 0 Then
             ArgsStr = ArgsStr + " -createcovitem"
         End If
         If String.IsNullOrEmpty(IniPath) Then
@@ -51,7 +51,7 @@ Module ExportUCDB
         End If
         ' The sheet title is used only when the setting is on and the title is non-empty;
         ' otherwise the title is the fixed word Testplan.
-        If Not String.IsNullOrEmpty(TestplanTitle) AndAlso (Settings And TestPlanSettingsEnum.xml2ucdb_use_sheet_name) <> 0 Then
+        If Not String.IsNullOrEmpty(TestplanTitle) AndAlso (Settings And SettingsFlag.USE_TP_TITLE) <> 0 Then
             ArgsStr = ArgsStr + " -title """ + TestplanTitle + """"
         Else
             ArgsStr = ArgsStr + " -title Testplan"

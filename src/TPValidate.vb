@@ -511,7 +511,7 @@ Module TPValidate
             If Answer = MsgBoxResult.Yes Then
                 ' Do nothing keep on running export
             ElseIf Answer = MsgBoxResult.No Then
-                If (Settings And SettingsType.InteractiveSetting) <> 0 Then
+                If (Settings And SettingsFlag.INTERACTIVE_VALIDATE) <> 0 Then
                     Dim Window As New ValidationReportForm(Log, SheetName)
                     Window.Show()
                 Else

@@ -397,7 +397,7 @@ Partial Friend Class UCDBLinkForm
         SheetName = GetActiveSheetName()
         'Locate the test plan on the active worksheet.  If the test plan can not be located, disable the add button.  In 
         'addtion, make sure that the TestPlan property values have been set within the TestPlanSupport class.
-        If LocateTestPlan(SheetName) Then
+        If LocateTestPlan(SheetName, False) Then
             AddButton.Enabled = True
         Else
             UpdateStatusStripLabel(GetErrorMsg(ErrorMsgEnum.can_not_locate_test_plan))
