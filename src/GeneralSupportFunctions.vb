@@ -154,7 +154,8 @@ Module GeneralSupportFunctions
     Public Sub UpdateAddInButtonsEnable(Optional DisableAll As Boolean = False, Optional WorkbookClosing As Boolean = False)
         Dim ButtonsEnableFalgUpdated As Integer
 
-        If DisableAll = True Then
+        ' With no workbook open there is no sheet to look at, and every flag stays off.
+        If DisableAll = True Or Not IsThereAWorkBook() Then
             ButtonsEnableFalgUpdated = 0
         Else
             TestplanInCurrentSheet = LocateTestPlan(GetActiveSheetName, False)

@@ -1,5 +1,8 @@
 Imports Excel = Microsoft.Office.Interop.Excel
 
+' The add-in keeps its state in globals, as in Excel's one process: one test at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Starts the add-in's globals on a fresh stand-in Excel with one workbook, and types a plan into
 ''' its sheet as a user would.

@@ -1,0 +1,76 @@
+Imports System.Collections.Generic
+Imports Microsoft.Win32
+Imports Excel = Microsoft.Office.Interop.Excel
+Imports Office = Microsoft.Office.Core
+
+''' <summary>The add-in as Excel starts it: registry, ribbon, button callbacks and events.</summary>
+Public Class ConnectTests
+    <Fact>
+    Sub NewTestplanFromTheRibbonThenTheButtonsFollowTheSelection()
+        Dim App As New Excel.Application
+        Dim AddIn As Connect = Install(App)
+        Dim Ribbon As New TestRibbon
+        AddIn.RibbonOnLoad(Ribbon)
+        Dim Control As New TestControl("InsertSubSectionButton")
+        Assert.False(AddIn.GettoXMLButtonEnabled(Control))
+
+        Dim Said = Answer(Sub() AddIn.TabEventsHandler(New TestControl("NewTestplanButton")),
+                          Sub(Shown)
+                              DirectCast(Shown, CreateTPForm).TPNameTextBox.Text = "Plan"
+                              Press(Shown, "Ok")
+                          End Sub)
+        Assert.Equal(1, Said.Count)
+        Assert.Equal("Section", CStr(App.Sheets("Plan").Range("B3").Value))
+        Assert.True(AddIn.GettoXMLButtonEnabled(Control))
+
+        App.ActiveSheet.Range("B5").Select()
+        Assert.True(AddIn.GetInsertSubSectionButtonEnabled(Control))
+        Ribbon.Invalidated.Clear()
+        App.ActiveSheet.Range("C3").Select()
+        Assert.False(AddIn.GetInsertSubSectionButtonEnabled(Control))
+        Assert.Contains("InsertSubSectionButton", Ribbon.Invalidated)
+        Assert.True(AddIn.GetInsertSectionButtonEnabled(Control))
+        App.ActiveSheet.Range("D:D").Select()
+        Assert.True(AddIn.GetDeleteUserColumnButtonEnabled(Control))
+        Assert.False(AddIn.GetDeleteSectionButtonEnabled(Control))
+        App.ActiveSheet.Range("B4:B6").Select()
+        Assert.True(AddIn.GetDeleteSectionButtonEnabled(Control))
+        App.ActiveSheet.Range("J20").Select()
+        Assert.False(AddIn.GetInsertSectionButtonEnabled(Control))
+        Assert.False(AddIn.GetInsertUserColumnButtonEnabled(Control))
+        Assert.True(AddIn.GetValidateButtonEnabled(Control))
+    End Sub
+
+    ''' <summary>Registers the add-in as its installer does, then connects it as Excel does.</summary>
+    Friend Shared Function Install(App As Excel.Application) As Connect
+        Using Key As RegistryKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\MiroTra\Dalrefen Testplan Tracking Excel AddIn\")
+            Key.SetValue("InstallDir", AppDomain.CurrentDomain.BaseDirectory)
+            Key.SetValue("Settings", 159, RegistryValueKind.DWord)
+            Key.SetValue("DefaultUCDBVer", 1, RegistryValueKind.DWord)
+        End Using
+        Dim AddIn As New Connect
+        AddIn.OnConnection(App, Extensibility.ext_ConnectMode.ext_cm_Startup, Nothing, Nothing)
+        AddIn.OnAddInsUpdate(Nothing)
+        Assert.Contains("onAction=""TabEventsHandler""", AddIn.GetCustomUI("Microsoft.Excel.Workbook"))
+        Return AddIn
+    End Function
+End Class
+
+Class TestRibbon
+    Implements Office.IRibbonUI
+    Public ReadOnly Invalidated As New List(Of String)
+
+    Public Sub InvalidateControl(ControlID As String) Implements Office.IRibbonUI.InvalidateControl
+        Invalidated.Add(ControlID)
+    End Sub
+End Class
+
+Class TestControl
+    Implements Office.IRibbonControl
+
+    Public Sub New(Id As String)
+        Me.Id = Id
+    End Sub
+
+    Public ReadOnly Property Id As String Implements Office.IRibbonControl.Id
+End Class

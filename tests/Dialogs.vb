@@ -1,0 +1,53 @@
+Imports System.Collections.Generic
+Imports System.Linq
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' Answers the dialogs that a job opens, as a user would: while the job runs, each new form that
+''' shows gets the next answer; a form with no answer left is closed. Returns what each form said.
+''' </summary>
+Module Dialogs
+    Function Answer(Job As Action, ParamArray Answers() As Action(Of Form)) As List(Of String)
+        Dim Said As New List(Of String)
+        Dim Pending As New Queue(Of Action(Of Form))(Answers)
+        Dim Seen As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Dim Ticker As New Timer With {.Interval = 50}
+        AddHandler Ticker.Tick,
+            Sub()
+                For Each Shown In Application.OpenForms.Cast(Of Form)().Where(Function(F) F.Visible AndAlso Not Seen.Contains(F)).ToList()
+                    Seen.Add(Shown)
+                    Said.Add(Text(Shown))
+                    If Pending.Count > 0 Then Pending.Dequeue()(Shown) Else Shown.Close()
+                Next
+            End Sub
+        Ticker.Start()
+        Try
+            Job()
+        Finally
+            Ticker.Dispose()
+        End Try
+        Return Said
+    End Function
+
+    ''' <summary>Presses the form's button that shows this text.</summary>
+    Function Click(Caption As String) As Action(Of Form)
+        Return Sub(Shown) Press(Shown, Caption)
+    End Function
+
+    Sub Press(Shown As Form, Caption As String)
+        Dim Found As Button = Buttons(Shown).FirstOrDefault(Function(B) B.Text.Replace("&", "") = Caption)
+        If Found Is Nothing Then Throw New InvalidOperationException("No button " & Caption & " on " & Text(Shown))
+        Found.PerformClick()
+    End Sub
+
+    Private Function Buttons(Parent As Control) As IEnumerable(Of Button)
+        Return Parent.Controls.OfType(Of Button)().Concat(Parent.Controls.Cast(Of Control)().SelectMany(Function(C) Buttons(C)))
+    End Function
+
+    ''' <summary>The form's title, and a message box's message after it.</summary>
+    Function Text(Shown As Form) As String
+        Dim Message As FieldInfo = Shown.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return Shown.Text & If(Message Is Nothing, "", ": " & CStr(Message.GetValue(Shown)))
+    End Function
+End Module
