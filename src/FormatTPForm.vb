@@ -186,7 +186,7 @@ Friend Class FormatTPForm
 
             For Column = AddInGlobalVariables.TPStartColumn To AddInGlobalVariables.TPLastColumn
                 'Check the empty cells in first row
-                Value = ExcelObjectsHandlers.GetCellValue(SheetName, AddInGlobalVariables.TPStartRow, Column).ToLower()
+                Value = ExcelObjectsHandlers.GetCellValue(SheetName, AddInGlobalVariables.TPStartRow, Column)?.ToLower()
                 If (String.IsNullOrEmpty(Value)) Then
                     ' Blank header cells get "-".
                     ExcelObjectsHandlers.SetCellValue(SheetName, AddInGlobalVariables.TPStartRow, Column, "-")

@@ -8,9 +8,8 @@ Public Class ConnectTests
     <Fact>
     Sub NewTestplanFromTheRibbonThenTheButtonsFollowTheSelection()
         Dim App As New Excel.Application
-        Dim AddIn As Connect = Install(App)
         Dim Ribbon As New TestRibbon
-        AddIn.RibbonOnLoad(Ribbon)
+        Dim AddIn As Connect = Install(App, Ribbon)
         Dim Control As New TestControl("InsertSubSectionButton")
         Assert.False(AddIn.GettoXMLButtonEnabled(Control))
 
@@ -41,8 +40,8 @@ Public Class ConnectTests
         Assert.True(AddIn.GetValidateButtonEnabled(Control))
     End Sub
 
-    ''' <summary>Registers the add-in as its installer does, then connects it as Excel does.</summary>
-    Friend Shared Function Install(App As Excel.Application) As Connect
+    ''' <summary>Registers the add-in as its installer does, then connects it and loads its ribbon as Excel does.</summary>
+    Friend Shared Function Install(App As Excel.Application, Optional Ribbon As TestRibbon = Nothing) As Connect
         Using Key As RegistryKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\MiroTra\Dalrefen Testplan Tracking Excel AddIn\")
             Key.SetValue("InstallDir", AppDomain.CurrentDomain.BaseDirectory)
             Key.SetValue("Settings", 159, RegistryValueKind.DWord)
@@ -52,6 +51,7 @@ Public Class ConnectTests
         AddIn.OnConnection(App, Extensibility.ext_ConnectMode.ext_cm_Startup, Nothing, Nothing)
         AddIn.OnAddInsUpdate(Nothing)
         Assert.Contains("onAction=""TabEventsHandler""", AddIn.GetCustomUI("Microsoft.Excel.Workbook"))
+        AddIn.RibbonOnLoad(If(Ribbon, New TestRibbon))
         Return AddIn
     End Function
 End Class

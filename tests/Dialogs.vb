@@ -5,7 +5,8 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' Answers the dialogs that a job opens, as a user would: while the job runs, each new form that
-''' shows gets the next answer; a form with no answer left is closed. Returns what each form said.
+''' shows, or that stays open after its answer, gets the next answer; a form with no answer left is
+''' closed. Returns what each form said.
 ''' </summary>
 Module Dialogs
     Function Answer(Job As Action, ParamArray Answers() As Action(Of Form)) As List(Of String)
@@ -18,7 +19,12 @@ Module Dialogs
                 For Each Shown In Application.OpenForms.Cast(Of Form)().Where(Function(F) F.Visible AndAlso Not Seen.Contains(F)).ToList()
                     Seen.Add(Shown)
                     Said.Add(Text(Shown))
-                    If Pending.Count > 0 Then Pending.Dequeue()(Shown) Else Shown.Close()
+                    ' The answer runs after this tick, so a dialog it opens gets its own answer.
+                    Dim Reply As Action(Of Form) = If(Pending.Count > 0, Pending.Dequeue(), Sub(F) F.Close())
+                    Shown.BeginInvoke(New Action(Sub()
+                                                     Reply(Shown)
+                                                     If Shown.Visible Then Seen.Remove(Shown)
+                                                 End Sub))
                 Next
             End Sub
         Ticker.Start()

@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports Excel = Microsoft.Office.Interop.Excel
 
 ' The add-in keeps its state in globals, as in Excel's one process: one test at a time.
@@ -30,5 +31,37 @@ Module PlanSheet
 
     Function Cell(Sheet As String, Row As Integer, Column As Integer) As String
         Return CStr(ExcelApplication.Sheets(Sheet).Cells(Row, Column).Value)
+    End Function
+
+    ''' <summary>The texts of a column from the given row down to the last filled one, "|" between.</summary>
+    Function Column(Sheet As String, Col As Integer, Optional FromRow As Integer = 4) As String
+        Dim Texts As New Collections.Generic.List(Of String)
+        Dim LastRow As Integer = ExcelApplication.Sheets(Sheet).UsedRange.Rows.Count
+        For Row = FromRow To LastRow
+            Texts.Add(Cell(Sheet, Row, Col))
+        Next
+        Return String.Join("|", Texts)
+    End Function
+
+    ''' <summary>Starts the add-in on a fresh stand-in Excel and makes the plan "Testplan" with its own New Testplan.</summary>
+    Function NewPlan() As Excel.Application
+        Dim App As New Excel.Application
+        ConnectTests.Install(App)
+        PressButton("NewTestplanButton", NameAndOk("Testplan"))
+        Return App
+    End Function
+
+    ''' <summary>Presses a ribbon button of the add-in, answering the dialogs that its job opens.</summary>
+    Function PressButton(Id As String, ParamArray Answers() As Action(Of Windows.Forms.Form)) As Collections.Generic.List(Of String)
+        Return Answer(Sub() AddInButtonClicked(Id), Answers)
+    End Function
+
+    ''' <summary>Answers a dialog of the add-in that asks for a name: types it, then presses Ok.</summary>
+    Function NameAndOk(Name As String) As Action(Of Windows.Forms.Form)
+        Return Sub(Shown)
+                   Dim Boxes = {"TPNameTextBox", "ColumnNameTextBox", "TabNameTextBox"}.SelectMany(Function(N) Shown.Controls.Find(N, True))
+                   Boxes.First().Text = Name
+                   Press(Shown, "Ok")
+               End Sub
     End Function
 End Module
