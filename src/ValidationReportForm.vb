@@ -76,7 +76,7 @@ Imports Microsoft.Office.Interop
         End If
         ErrWarnDataGridView.Item("Number", RowIndex).Value = ErrWarnNumber
         ErrWarnDataGridView.Item("Description", RowIndex).Value = ErrWarnStruct.Msg
-        ErrWarnDataGridView.Item("Sheetname", RowIndex).Value = ErrWarnStruct.SheetName
+        ErrWarnDataGridView.Item("SheetName", RowIndex).Value = ErrWarnStruct.SheetName
         ' The Row and Column texts are parsed back on double-click by GetRowFormGrid and
         ' GetColumnNum, so their formats must stay readable by those.
         ErrWarnDataGridView.Item("Row", RowIndex).Value = TestplanSupport.GetRowString(ErrWarnStruct.RowNumber)
@@ -216,7 +216,7 @@ Imports Microsoft.Office.Interop
 
             ' With FullRowSelect, the double-clicked row is the selected row.
             Dim i As Integer = ErrWarnDataGridView.SelectedRows().Item(0).Index
-            Dim SelectedSheetName As String = ErrWarnDataGridView.Item("Sheetname", i).Value
+            Dim SelectedSheetName As String = ErrWarnDataGridView.Item("SheetName", i).Value
             Dim CellValue As String = ErrWarnDataGridView.Item("Row", i).Value
             Dim SelectRow As Integer = GetRowFormGrid(CellValue)
             CellValue = ErrWarnDataGridView.Item("Column", i).Value

@@ -40,10 +40,15 @@ Public Class ConnectTests
         Assert.True(AddIn.GetValidateButtonEnabled(Control))
     End Sub
 
+    ''' <summary>As in the host, a document that the add-in starts goes to the opener on PATH.</summary>
+    Shared Sub New()
+        Host.OpenDocumentsWithOpener()
+    End Sub
+
     ''' <summary>Registers the add-in as its installer does, then connects it and loads its ribbon as Excel does.</summary>
     Friend Shared Function Install(App As Excel.Application, Optional Ribbon As TestRibbon = Nothing) As Connect
         Using Key As RegistryKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\MiroTra\Dalrefen Testplan Tracking Excel AddIn\")
-            Key.SetValue("InstallDir", AppDomain.CurrentDomain.BaseDirectory)
+            Key.SetValue("InstallDir", AppDomain.CurrentDomain.BaseDirectory.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar)
             Key.SetValue("Settings", 159, RegistryValueKind.DWord)
             Key.SetValue("DefaultUCDBVer", 1, RegistryValueKind.DWord)
         End Using

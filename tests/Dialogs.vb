@@ -36,6 +36,14 @@ Module Dialogs
         Return Said
     End Function
 
+    ''' <summary>Answers a file dialog: types the file name, then presses Save or Open.</summary>
+    Function FileName(Path As String) As Action(Of Form)
+        Return Sub(Shown)
+                   Shown.Controls.Cast(Of Control)().SelectMany(Function(C) C.Controls.Cast(Of Control)().Concat({C})).OfType(Of ComboBox)().First(Function(C) C.DropDownStyle = ComboBoxStyle.DropDown).Text = Path
+                   Press(Shown, If(Buttons(Shown).Any(Function(B) B.Text.Replace("&", "") = "Save"), "Save", "Open"))
+               End Sub
+    End Function
+
     ''' <summary>Presses the form's button that shows this text.</summary>
     Function Click(Caption As String) As Action(Of Form)
         Return Sub(Shown) Press(Shown, Caption)

@@ -17,7 +17,7 @@ Imports Forms = System.Windows.Forms
 Imports Excel = Microsoft.Office.Interop.Excel
 Imports Office = Microsoft.Office.Core
 
-Module Host
+Public Module Host
     Private ReadOnly App As New Excel.Application
     Private ReadOnly AddIn As New DrabeTra.Connect
     Private ReadOnly Ribbon As New RibbonUI
@@ -32,8 +32,7 @@ Module Host
         If Key.GetValue("DefaultUCDBVer") Is Nothing Then Key.SetValue("DefaultUCDBVer", 1, RegistryValueKind.DWord)
         Key.Close()
 
-        Dim Patcher As New HarmonyLib.Harmony("DrabeTra.Host")
-        Patcher.Patch(HarmonyLib.AccessTools.Method(GetType(Process), "StartWithShellExecuteEx"), finalizer:=New HarmonyLib.HarmonyMethod(GetType(Host).GetMethod("OpenWithOpener")))
+        OpenDocumentsWithOpener()
         Invoker = New Forms.Control
         Invoker.CreateControl()
         Dim Custom As Array = Nothing
@@ -55,6 +54,12 @@ Module Host
         Forms.Application.Run()
         AddIn.OnBeginShutdown(Custom)
         AddIn.OnDisconnection(Extensibility.ext_DisconnectMode.ext_dm_HostShutdown, Custom)
+    End Sub
+
+    ''' <summary>From now on Process.Start(document) hands the document to xdg-open on PATH.</summary>
+    Public Sub OpenDocumentsWithOpener()
+        Dim Patcher As New HarmonyLib.Harmony("DrabeTra.Host")
+        Patcher.Patch(HarmonyLib.AccessTools.Method(GetType(Process), "StartWithShellExecuteEx"), finalizer:=New HarmonyLib.HarmonyMethod(GetType(Host).GetMethod("OpenWithOpener")))
     End Sub
 
     Public Function OpenWithOpener(__exception As Exception, startInfo As ProcessStartInfo, ByRef __result As Boolean) As Exception
