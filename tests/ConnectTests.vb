@@ -40,9 +40,9 @@ Public Class ConnectTests
         Assert.True(AddIn.GetValidateButtonEnabled(Control))
     End Sub
 
-    ''' <summary>As in the host, a document that the add-in starts goes to the opener on PATH.</summary>
+    ''' <summary>As in the host, what the add-in starts through the shell runs as on Windows.</summary>
     Shared Sub New()
-        Host.OpenDocumentsWithOpener()
+        Host.RunShellExecuteAsWindows()
     End Sub
 
     ''' <summary>Registers the add-in as its installer does, then connects it and loads its ribbon as Excel does.</summary>

@@ -8,12 +8,6 @@ Imports Excel = Microsoft.Office.Interop.Excel
 
 ''' <summary>Validate, Export to XML, Settings and Help, each through its ribbon button.</summary>
 Public Class MenuEventsTests
-    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "DrabeTraTests")
-
-    Public Sub New()
-        Directory.CreateDirectory(Folder)
-    End Sub
-
     ''' <summary>A plan on two tabs with a section repeated out of order, a wrong weight and a link with no type.</summary>
     Private Function FaultyPlan() As Excel.Application
         Dim App As Excel.Application = NewPlan()
@@ -57,8 +51,7 @@ Public Class MenuEventsTests
     Sub ValidateNonInteractiveSavesTheReportAndOpensIt()
         Dim App As Excel.Application = FaultyPlan()
         Settings = Settings And Not SettingsFlag.INTERACTIVE_VALIDATE
-        Dim Saved As String = Path.Combine(Folder, "report.txt")
-        File.Delete(Saved)
+        Dim Saved As String = TestFile("report.txt")
         Dim Said = PressButton("ValidateButton", FileName(Saved))
         Assert.Single(Said)
         Dim Text As String = File.ReadAllText(Saved)
@@ -104,8 +97,7 @@ Public Class MenuEventsTests
         TypeRows("Testplan", 5, 3, "A & <b> ""c""||||")
         TypeRows("Testplan", 7, 2, "!|note|||||")
         TypeRows("Testplan", 4, 7, "x")
-        Dim Xml As String = Path.Combine(Folder, "plan.xml")
-        File.Delete(Xml)
+        Dim Xml As String = TestFile("plan.xml")
         PressButton("ExportXMLButton", Click("Cancel"))
         Assert.False(File.Exists(Xml))
         PressButton("ExportXMLButton", Click("No"))
@@ -142,7 +134,7 @@ Public Class MenuEventsTests
     Sub HelpOpensTheFileOrSaysItIsMissing()
         NewPlan()
         Assert.Empty(PressButton("HelpButton"))
-        HelpFilePath = Path.Combine(Folder, "missing.pdf")
+        HelpFilePath = TestFile("missing.pdf")
         Assert.Equal("Error: Could not locate help files.", PressButton("HelpButton").Single())
     End Sub
 

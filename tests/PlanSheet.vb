@@ -51,6 +51,16 @@ Module PlanSheet
         Return App
     End Function
 
+    ''' <summary>A fresh path for a file or folder of a test, in the temporary folder.</summary>
+    Function TestFile(Name As String) As String
+        Dim Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "DrabeTraTests")
+        IO.Directory.CreateDirectory(Folder)
+        Dim FilePath As String = IO.Path.Combine(Folder, Name)
+        If IO.Directory.Exists(FilePath) Then IO.Directory.Delete(FilePath, True)
+        IO.File.Delete(FilePath)
+        Return FilePath
+    End Function
+
     ''' <summary>Presses a ribbon button of the add-in, answering the dialogs that its job opens.</summary>
     Function PressButton(Id As String, ParamArray Answers() As Action(Of Windows.Forms.Form)) As Collections.Generic.List(Of String)
         Return Answer(Sub() AddInButtonClicked(Id), Answers)

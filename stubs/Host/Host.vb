@@ -5,8 +5,9 @@
 ' and runs each on the UI thread:
 '   press <button id>           select <A1 references>      type <cell> <text>  (\n: new line)
 '   sheet <name>                show                        buttons             quit
-' Mono 6.8 gives up on Process.Start(document) before it tries the desktop's opener, so the host
-' hands such a document to `xdg-open` on PATH, as Windows' shell would to the program for its type.
+' Process.Start through the shell runs as Windows' shell would: a document goes to the opener
+' (`xdg-open` on PATH), a program gets its arguments as they are. Mono 6.8's shell-execute never
+' reaches the opener and parses the arguments as a POSIX shell, dropping the backslashes of paths.
 Imports System.Collections.Generic
 Imports System.Diagnostics
 Imports System.Linq
@@ -32,7 +33,7 @@ Public Module Host
         If Key.GetValue("DefaultUCDBVer") Is Nothing Then Key.SetValue("DefaultUCDBVer", 1, RegistryValueKind.DWord)
         Key.Close()
 
-        OpenDocumentsWithOpener()
+        RunShellExecuteAsWindows()
         Invoker = New Forms.Control
         Invoker.CreateControl()
         Dim Custom As Array = Nothing
@@ -56,18 +57,23 @@ Public Module Host
         AddIn.OnDisconnection(Extensibility.ext_DisconnectMode.ext_dm_HostShutdown, Custom)
     End Sub
 
-    ''' <summary>From now on Process.Start(document) hands the document to xdg-open on PATH.</summary>
-    Public Sub OpenDocumentsWithOpener()
+    ''' <summary>From now on Process.Start with the shell runs as Windows' shell does (see the top).</summary>
+    Public Sub RunShellExecuteAsWindows()
         Dim Patcher As New HarmonyLib.Harmony("DrabeTra.Host")
-        Patcher.Patch(HarmonyLib.AccessTools.Method(GetType(Process), "StartWithShellExecuteEx"), finalizer:=New HarmonyLib.HarmonyMethod(GetType(Host).GetMethod("OpenWithOpener")))
+        Patcher.Patch(HarmonyLib.AccessTools.Method(GetType(Process), "StartWithShellExecuteEx"), prefix:=New HarmonyLib.HarmonyMethod(GetType(Host).GetMethod("ShellExecute")))
     End Sub
 
-    Public Function OpenWithOpener(__exception As Exception, startInfo As ProcessStartInfo, ByRef __result As Boolean) As Exception
-        If TypeOf __exception IsNot ComponentModel.Win32Exception Then Return __exception
-        Dim Opener As Process = Process.Start(New ProcessStartInfo("xdg-open", """" & startInfo.FileName & """") With {.UseShellExecute = False})
-        Opener.WaitForExit()
-        __result = Opener.ExitCode = 0
-        Return Nothing
+    Public Function ShellExecute(startInfo As ProcessStartInfo, ByRef __result As Boolean) As Boolean
+        Dim Program As String = startInfo.FileName
+        Dim Arguments As String = startInfo.Arguments
+        If IO.File.Exists(Program) Then
+            Arguments = """" & Program & """"
+            Program = "xdg-open"
+        End If
+        Dim Started As Process = Process.Start(New ProcessStartInfo(Program, Arguments.Replace("\", "\\")) With {.UseShellExecute = False})
+        Started.WaitForExit()
+        __result = Started.ExitCode = 0
+        Return False
     End Function
 
     ' A command waits for the one before it, so a modal dialog holds the next command back.
