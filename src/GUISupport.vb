@@ -237,7 +237,7 @@ Module GUISupport
             If SelectedRow <> TPLastRow Then
 
                 CurrLine = SelectedRow + 1
-                While GetCellValue(SheetName, CurrLine, CInt(TPStartRow)) = "!"
+                While GetCellValue(SheetName, CurrLine, TPStartColumn) = "!"
                     CurrLine += 1
                 End While
 
