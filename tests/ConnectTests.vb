@@ -1,19 +1,17 @@
-Imports System.Collections.Generic
 Imports Microsoft.Win32
 Imports Excel = Microsoft.Office.Interop.Excel
-Imports Office = Microsoft.Office.Core
 
 ''' <summary>The add-in as Excel starts it: registry, ribbon, button callbacks and events.</summary>
 Public Class ConnectTests
     <Fact>
     Sub NewTestplanFromTheRibbonThenTheButtonsFollowTheSelection()
         Dim App As New Excel.Application
-        Dim Ribbon As New TestRibbon
+        Dim Ribbon As New Host.RibbonUI
         Dim AddIn As Connect = Install(App, Ribbon)
-        Dim Control As New TestControl("InsertSubSectionButton")
+        Dim Control As New Host.RibbonControl("InsertSubSectionButton")
         Assert.False(AddIn.GettoXMLButtonEnabled(Control))
 
-        Dim Said = Answer(Sub() AddIn.TabEventsHandler(New TestControl("NewTestplanButton")),
+        Dim Said = Answer(Sub() AddIn.TabEventsHandler(New Host.RibbonControl("NewTestplanButton")),
                           Sub(Shown)
                               DirectCast(Shown, CreateTPForm).TPNameTextBox.Text = "Plan"
                               Press(Shown, "Ok")
@@ -24,10 +22,10 @@ Public Class ConnectTests
 
         App.ActiveSheet.Range("B5").Select()
         Assert.True(AddIn.GetInsertSubSectionButtonEnabled(Control))
-        Ribbon.Invalidated.Clear()
+        Ribbon.Dirty.Clear()
         App.ActiveSheet.Range("C3").Select()
         Assert.False(AddIn.GetInsertSubSectionButtonEnabled(Control))
-        Assert.Contains("InsertSubSectionButton", Ribbon.Invalidated)
+        Assert.Contains("InsertSubSectionButton", Ribbon.Dirty)
         Assert.True(AddIn.GetInsertSectionButtonEnabled(Control))
         App.ActiveSheet.Range("D:D").Select()
         Assert.True(AddIn.GetDeleteUserColumnButtonEnabled(Control))
@@ -46,7 +44,7 @@ Public Class ConnectTests
     End Sub
 
     ''' <summary>Registers the add-in as its installer does, then connects it and loads its ribbon as Excel does.</summary>
-    Friend Shared Function Install(App As Excel.Application, Optional Ribbon As TestRibbon = Nothing) As Connect
+    Friend Shared Function Install(App As Excel.Application, Optional Ribbon As Host.RibbonUI = Nothing) As Connect
         Using Key As RegistryKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\MiroTra\Dalrefen Testplan Tracking Excel AddIn\")
             Key.SetValue("InstallDir", AppDomain.CurrentDomain.BaseDirectory.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar)
             Key.SetValue("Settings", 159, RegistryValueKind.DWord)
@@ -56,26 +54,7 @@ Public Class ConnectTests
         AddIn.OnConnection(App, Extensibility.ext_ConnectMode.ext_cm_Startup, Nothing, Nothing)
         AddIn.OnAddInsUpdate(Nothing)
         Assert.Contains("onAction=""TabEventsHandler""", AddIn.GetCustomUI("Microsoft.Excel.Workbook"))
-        AddIn.RibbonOnLoad(If(Ribbon, New TestRibbon))
+        AddIn.RibbonOnLoad(If(Ribbon, New Host.RibbonUI))
         Return AddIn
     End Function
-End Class
-
-Class TestRibbon
-    Implements Office.IRibbonUI
-    Public ReadOnly Invalidated As New List(Of String)
-
-    Public Sub InvalidateControl(ControlID As String) Implements Office.IRibbonUI.InvalidateControl
-        Invalidated.Add(ControlID)
-    End Sub
-End Class
-
-Class TestControl
-    Implements Office.IRibbonControl
-
-    Public Sub New(Id As String)
-        Me.Id = Id
-    End Sub
-
-    Public ReadOnly Property Id As String Implements Office.IRibbonControl.Id
 End Class

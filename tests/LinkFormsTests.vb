@@ -98,7 +98,7 @@ Public Class LinkFormsTests
         Part(Of ListBox)(Form, "LinkValuesListBox").SelectedItem = "alu"
         Press(Form, "Add Rule")
         Dim Rule As UCDBRuleForm = Application.OpenForms.OfType(Of UCDBRuleForm)().Single()
-        WaitFor(Function() Form.ActiveForm Is Rule)
+        WaitFor(Function() System.Windows.Forms.Form.ActiveForm Is Rule)
         Assert.Equal("Coverage", Part(Of ComboBox)(Rule, "TypeComboBox").Text)
         Press(Rule, "Add")
         Assert.Equal("COVERAGE:RECURSIVE:DU:TOTAL:s:alu|Rule", Cell("Testplan", 4, 5) & "|" & Cell("Testplan", 4, 6))

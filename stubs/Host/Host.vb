@@ -199,7 +199,7 @@ Public Module Host
 End Module
 
 ' Excel's ribbon for the add-in: it keeps each button's state until the add-in invalidates it.
-Class RibbonUI
+Public Class RibbonUI
     Implements Office.IRibbonUI
     Public ReadOnly Enabled As New Dictionary(Of String, Boolean)
     Public ReadOnly Dirty As New HashSet(Of String)
@@ -209,7 +209,7 @@ Class RibbonUI
     End Sub
 End Class
 
-Class RibbonControl
+Public Class RibbonControl
     Implements Office.IRibbonControl
 
     Public Sub New(Id As String)
