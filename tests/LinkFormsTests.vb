@@ -17,12 +17,12 @@ Public Class LinkFormsTests
         Return App
     End Function
 
-    ''' <summary>Opens the link form as the Add Link button does and waits for its list.</summary>
-    Private Function LinkForm(Type As String) As UCDBLinkForm
+    ''' <summary>Opens the link form as the Add Link button does and waits for the list of a type.</summary>
+    Private Function LinkForm(Type As String, Expected As String) As UCDBLinkForm
         PressButton("AddLinkButton")
         Dim Form As UCDBLinkForm = Application.OpenForms.OfType(Of UCDBLinkForm)().Single()
         Part(Of ListBox)(Form, "CoverageTypeListBox").SelectedItem = Type
-        WaitFor(Function() Part(Of ListBox)(Form, "LinkValuesListBox").Items.Count > 0)
+        WaitFor(Function() Listed(Form, "LinkValuesListBox") = Expected)
         Return Form
     End Function
 
@@ -48,14 +48,13 @@ Public Class LinkFormsTests
     Sub LinkFormAddsTheChosenItemsToTheLinkAndTypeCells()
         Dim App As Excel.Application = LinkedPlan()
         App.ActiveSheet.Range("E5").Select()
-        Dim Form As UCDBLinkForm = LinkForm("CoverGroup")
-        Assert.Equal("cg_ops|cg_mode", Listed(Form, "LinkValuesListBox"))
+        Dim Form As UCDBLinkForm = LinkForm("CoverGroup", "cg_ops|cg_mode")
         Part(Of CheckBox)(Form, "FullPathCheckBox").Checked = True
         WaitFor(Function() Listed(Form, "LinkValuesListBox") = "/top/alu0/cg_ops|/top/alu0/cg_mode")
         Part(Of TextBox)(Form, "SearchTextBox").Text = "mode"
         WaitFor(Function() Listed(Form, "LinkValuesListBox") = "/top/alu0/cg_mode")
         Part(Of ListBox)(Form, "LinkValuesListBox").SelectedIndex = 0
-        Press(Form, "Add")
+        Assert.Empty(Answer(Sub() Press(Form, "Add")))
         Assert.Equal("/top/alu0/cg_mode|CoverGroup", Cell("Testplan", 5, 5) & "|" & Cell("Testplan", 5, 6))
         Assert.Equal("$E$7", App.ActiveSheet.Selection.Address())
 
@@ -65,7 +64,7 @@ Public Class LinkFormsTests
         App.ActiveSheet.Range("E7").Select()
         Part(Of ListBox)(Form, "CoverageTypeListBox").SelectedItem = "Testplan"
         Part(Of TextBox)(Form, "XMLFileTextBox").Text = "sub.xml"
-        Press(Form, "Add")
+        Assert.Empty(Answer(Sub() Press(Form, "Add")))
         Assert.Equal("-format " & Part(Of ComboBox)(Form, "FormatComboBox").Text & " ""sub.xml""|XML", Cell("Testplan", 7, 5) & "|" & Cell("Testplan", 7, 6))
         Form.Close()
     End Sub
@@ -74,7 +73,7 @@ Public Class LinkFormsTests
     Sub ShowBinsListsTheBinKindsAndAddsTheChosenBins()
         Dim App As Excel.Application = LinkedPlan()
         App.ActiveSheet.Range("E4").Select()
-        Dim Form As UCDBLinkForm = LinkForm("CoverGroup")
+        Dim Form As UCDBLinkForm = LinkForm("CoverGroup", "cg_ops|cg_mode")
         Part(Of CheckBox)(Form, "FullPathCheckBox").Checked = True
         WaitFor(Function() Listed(Form, "LinkValuesListBox") = "/top/alu0/cg_ops|/top/alu0/cg_mode")
         Part(Of ListBox)(Form, "LinkValuesListBox").SelectedIndex = 0
@@ -84,7 +83,7 @@ Public Class LinkFormsTests
         Part(Of ListBox)(Bins, "BinTypeListBox").SelectedItem = "bins"
         WaitFor(Function() Listed(Bins, "BinLinkValuesListBox") = "/top/alu0/cg_ops/add")
         Part(Of ListBox)(Bins, "BinLinkValuesListBox").SelectedIndex = 0
-        Press(Bins, "Add")
+        Assert.Empty(Answer(Sub() Press(Bins, "Add")))
         Assert.Equal("/top/alu0/cg_ops/add|Bin", Cell("Testplan", 4, 5) & "|" & Cell("Testplan", 4, 6))
         Bins.Close()
         Form.Close()
@@ -94,13 +93,13 @@ Public Class LinkFormsTests
     Sub AddRuleBuildsTheRuleOfTheSelectedDesignUnit()
         Dim App As Excel.Application = LinkedPlan()
         App.ActiveSheet.Range("E4").Select()
-        Dim Form As UCDBLinkForm = LinkForm("DU")
+        Dim Form As UCDBLinkForm = LinkForm("DU", "alu")
         Part(Of ListBox)(Form, "LinkValuesListBox").SelectedItem = "alu"
         Press(Form, "Add Rule")
         Dim Rule As UCDBRuleForm = Application.OpenForms.OfType(Of UCDBRuleForm)().Single()
         WaitFor(Function() System.Windows.Forms.Form.ActiveForm Is Rule)
         Assert.Equal("Coverage", Part(Of ComboBox)(Rule, "TypeComboBox").Text)
-        Press(Rule, "Add")
+        Assert.Empty(Answer(Sub() Press(Rule, "Add")))
         Assert.Equal("COVERAGE:RECURSIVE:DU:TOTAL:s:alu|Rule", Cell("Testplan", 4, 5) & "|" & Cell("Testplan", 4, 6))
 
         App.ActiveSheet.Range("E5").Select()
