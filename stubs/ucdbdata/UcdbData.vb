@@ -94,9 +94,9 @@ Module UcdbData
     ' their objects.
     Private Function Combine(Entries As List(Of Double())) As Double()
         Dim Counted = Entries.Where(Function(E) E(1) > 0).ToList()
-        Dim Weights As Double = Counted.Sum(Function(E) E(If(E.Length > 2, 2, 1)))
+        Dim Weights As Double = Counted.Sum(Function(E) E(2))
         If Weights = 0 Then Return {0, 0}
-        Return {Counted.Sum(Function(E) E(0) * E(If(E.Length > 2, 2, 1))) / Weights, Counted.Sum(Function(E) E(1))}
+        Return {Counted.Sum(Function(E) E(0) * E(2)) / Weights, Counted.Sum(Function(E) E(1))}
     End Function
 
     Private Function Line(Number As String, Title As String, Figures As Double()) As String
