@@ -5,6 +5,13 @@ Imports Excel = Microsoft.Office.Interop.Excel
 
 ''' <summary>Add Link on a plan linked to a hand-written .ucdb: the link form, Show Bins and Add Rule.</summary>
 Public Class LinkFormsTests
+    ''' <summary>Forms that a failed test left open would take the next test's answers.</summary>
+    Public Sub New()
+        For Each Shown In Application.OpenForms.Cast(Of Form)().ToList()
+            Shown.Close()
+        Next
+    End Sub
+
     ''' <summary>A plan with a comment row, linked to coverage as a simulation would record it.</summary>
     Private Function LinkedPlan() As Excel.Application
         Dim App As Excel.Application = NewPlan()
@@ -97,7 +104,9 @@ Public Class LinkFormsTests
         Part(Of ListBox)(Form, "LinkValuesListBox").SelectedItem = "alu"
         Press(Form, "Add Rule")
         Dim Rule As UCDBRuleForm = Application.OpenForms.OfType(Of UCDBRuleForm)().Single()
-        WaitFor(Function() System.Windows.Forms.Form.ActiveForm Is Rule)
+        ' The rule form reads the sheet and its link record when it is activated.
+        Dim RuleSheet As Reflection.FieldInfo = GetType(UCDBRuleForm).GetField("SheetName", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        WaitFor(Function() CStr(RuleSheet.GetValue(Rule)) = "Testplan")
         Assert.Equal("Coverage", Part(Of ComboBox)(Rule, "TypeComboBox").Text)
         Assert.Empty(Answer(Sub() Press(Rule, "Add")))
         Assert.Equal("COVERAGE:RECURSIVE:DU:TOTAL:s:alu|Rule", Cell("Testplan", 4, 5) & "|" & Cell("Testplan", 4, 6))
