@@ -16,6 +16,11 @@ Partial Friend Class UCDBLinkForm
     Dim BinDialog As UCDBBinLinkForm = Nothing
     Dim AddLinksThread As System.Threading.Thread = Nothing
     ''' <summary>
+    ''' The search text, kept on the form's thread for the background thread: reading the text box
+    ''' there while the user types into it fails under Mono.
+    ''' </summary>
+    Dim SearchText As String = ""
+    ''' <summary>
     ''' Because this field is Shared, the list outlives this dialog. A test plan whose re-extraction
     ''' was declined is not asked about again when the dialog is reopened.
     ''' </summary>
@@ -174,13 +179,13 @@ Partial Friend Class UCDBLinkForm
                 End If
 
                 'See if the search text has changed.
-                If OldSearchText <> SearchTextBox.Text Then
+                If OldSearchText <> SearchText Then
                     ' When the new text contains the old text, every item matching the new text
                     ' also matched the old one, so pruning the current list gives the same result
                     ' as rereading. For example, narrowing "top" to "top.u1" only drops items. The
                     ' file position is kept, so lines not yet read are later filtered with the new
                     ' text.
-                    If Not String.IsNullOrEmpty(OldSearchText) AndAlso SearchTextBox.Text.Contains(OldSearchText) Then
+                    If Not String.IsNullOrEmpty(OldSearchText) AndAlso SearchText.Contains(OldSearchText) Then
                         'If the new text contains the old text, we can scroll through the list instead of the cache.
                         UseList = True
                         CurrentListIndex = 0
@@ -195,7 +200,7 @@ Partial Friend Class UCDBLinkForm
                         End If
                     End If
 
-                    OldSearchText = SearchTextBox.Text 'Update the search text we are searching by.
+                    OldSearchText = SearchText 'Update the search text we are searching by.
                     If String.IsNullOrEmpty(OldSearchText) Then
                         UpdateStatusStripLabel("Updating links in progress ...", False)
                     Else
@@ -753,6 +758,10 @@ Partial Friend Class UCDBLinkForm
         Catch ex As Exception
             ExceptionHandler.HandleException(ex, GetErrorMsg(ErrorMsgEnum.fatal_error, CStr(40)))
         End Try
+    End Sub
+
+    Private Sub SearchTextBox_TextChanged(sender As Object, e As EventArgs) Handles SearchTextBox.TextChanged
+        SearchText = SearchTextBox.Text
     End Sub
 
     Private Sub LinkValuesListBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LinkValuesListBox.SelectedIndexChanged
