@@ -17,7 +17,8 @@ Partial Friend Class UCDBLinkForm
     Dim AddLinksThread As System.Threading.Thread = Nothing
     ''' <summary>
     ''' The search text, kept on the form's thread for the background thread: reading the text box
-    ''' there while the user types into it fails under Mono.
+    ''' there while the user types into it fails under Mono, as changing controls does (see
+    ''' ClearLinkValuesListBox).
     ''' </summary>
     Dim SearchText As String = ""
     ''' <summary>
@@ -101,6 +102,12 @@ Partial Friend Class UCDBLinkForm
     '
     '************************************************************************************************************************
     Private Sub ClearLinkValuesListBox()
+        If InvokeRequired Then
+            ' The background thread changes the form's controls through the form's thread: under
+            ' Mono, changing them from another thread fails while the form paints.
+            Invoke(New Action(AddressOf ClearLinkValuesListBox))
+            Exit Sub
+        End If
         LinkValuesListBox.Items.Clear()
         ' Clear does not reset HorizontalExtent, so it is set back to 0 to stop the scrollbar
         ' staying sized for removed entries.
@@ -229,7 +236,7 @@ Partial Friend Class UCDBLinkForm
                         ' RemoveAt shifts the next item into the same index, so the index advances
                         ' only when the current item is kept.
                         If Not LinkValuesListBox.Items(CurrentListIndex).ToString.Contains(OldSearchText) Then
-                            LinkValuesListBox.Items.RemoveAt(CurrentListIndex)
+                            Invoke(New Action(Sub() LinkValuesListBox.Items.RemoveAt(CurrentListIndex)))
                         Else
                             CurrentListIndex += 1
                         End If
@@ -282,7 +289,7 @@ Partial Friend Class UCDBLinkForm
                                     Continue Do
                                 End If
                             End If
-                            LinkValuesListBox.Items.Add(ValueString)
+                            Invoke(New Action(Sub() LinkValuesListBox.Items.Add(ValueString)))
                         End If
                     End If
                 End If
@@ -352,6 +359,10 @@ Partial Friend Class UCDBLinkForm
     '
     '************************************************************************************************************************
     Private Sub UpdateStatusStripLabel(ByVal StatusString As String, Optional ByVal StartTimer As Boolean = True)
+        If InvokeRequired Then
+            Invoke(New Action(Sub() UpdateStatusStripLabel(StatusString, StartTimer)))
+            Exit Sub
+        End If
         StripStatusLabel.Text = StatusString
         ' With AutoReset False and a 30000 ms interval, the timer fires once. Re-enabling restarts
         ' the interval, so each message gets a full 30 seconds.
