@@ -516,7 +516,7 @@ Module EditorSupport
         If (SelectSection) Then
             ExcelObjectsHandlers.SelectCell(SheetName, PrevSectionLoc.SecStart, AddInGlobalVariables.TPStartColumn + 1)
         Else
-            ExcelObjectsHandlers.SelectCell(SheetName, CurSectionLoc.SecStart + 1 + (PrevSectionLoc.SecEnd - PrevSectionLoc.SecStart), AddInGlobalVariables.TPStartColumn + 1)
+            ExcelObjectsHandlers.SelectCell(SheetName, PrevSectionLoc.SecStart + 1 + (CurSectionLoc.SecEnd - CurSectionLoc.SecStart), AddInGlobalVariables.TPStartColumn + 1)
         End If
 
     End Sub

@@ -94,7 +94,11 @@ Public Class EditorEventsTests
         Assert.Contains("first section", PressButton("SectionUpButton").Single())
         PressButton("SectionDownButton")
         Assert.Equal("Section 1|SubSection 1.1|Section 2", Column("Testplan", 3))
-        App.ActiveSheet.Range("B6").Select()
+        ' The moved section stays selected at its new place.
+        App.ActiveSheet.Range("B4").Select()
+        PressButton("SectionDownButton")
+        Assert.Equal("Section 2|Section 1|SubSection 1.1", Column("Testplan", 3))
+        Assert.Equal("$C$5", App.ActiveSheet.Selection.Address())
         Assert.Contains("last section", PressButton("SectionDownButton").Single())
     End Sub
 
