@@ -12,6 +12,12 @@ Partial Public Class UCDBBinLinkForm
     Private _LinkFilePath As String = Nothing
 
     Private _AddBinLinksThread As Thread = Nothing
+    ''' <summary>
+    ''' The search text, kept on the form's thread for the worker: reading the text box there while
+    ''' the user types into it fails under Mono, as changing controls does (see
+    ''' ClearLinkValuesListBox).
+    ''' </summary>
+    Private _SearchText As String = ""
 
     Public Sub New()
         InitializeComponent()
@@ -23,6 +29,10 @@ Partial Public Class UCDBBinLinkForm
     ''' </summary>
     Private Sub UpdateStatusStripLabel(ByVal StatusString As String, _
                                        Optional ByVal StartTimer As Boolean = True)
+        If InvokeRequired Then
+            Invoke(New Action(Sub() UpdateStatusStripLabel(StatusString, StartTimer)))
+            Exit Sub
+        End If
         StripStatusLabel.Text = StatusString
         StatusBarLabelTimer.Enabled = False
         If StartTimer Then StatusBarLabelTimer.Enabled = True
@@ -77,6 +87,12 @@ Partial Public Class UCDBBinLinkForm
     End Sub
 
     Private Sub ClearLinkValuesListBox()
+        If InvokeRequired Then
+            ' The worker changes the form's controls through the form's thread: under Mono,
+            ' changing them from another thread fails while the form paints.
+            Invoke(New Action(AddressOf ClearLinkValuesListBox))
+            Exit Sub
+        End If
         BinLinkValuesListBox.Items.Clear()
         ' The horizontal extent is reset so the scroll width of a longer earlier list does not
         ' carry over.
@@ -122,12 +138,12 @@ Partial Public Class UCDBBinLinkForm
                     End If
                 End If
 
-                If LastSearchString <> SearchTextBox.Text Then
+                If LastSearchString <> _SearchText Then
                     ' If the new text contains the old text, the current list already holds every
                     ' match, so it is filtered in place. For example, going from "ab" to "abc"
                     ' filters, while going from "abc" to "ab" rereads the file.
                     If (Not String.IsNullOrEmpty(LastSearchString)) AndAlso _
-                        SearchTextBox.Text.Contains(LastSearchString) Then
+                        _SearchText.Contains(LastSearchString) Then
                         UpdateExistingLinks = True
                         LinkIndex = 0
                     Else
@@ -141,7 +157,7 @@ Partial Public Class UCDBBinLinkForm
                         End If
                     End If
 
-                    LastSearchString = SearchTextBox.Text
+                    LastSearchString = _SearchText
 
                     If String.IsNullOrEmpty(LastSearchString) Then
                         UpdateStatusStripLabel("Updating links in progress ...", _
@@ -159,7 +175,7 @@ Partial Public Class UCDBBinLinkForm
                     ' the later items down. No new lines are read until this filtering is done.
                     If LinkIndex < BinLinkValuesListBox.Items.Count Then
                         If Not BinLinkValuesListBox.Items.Item(LinkIndex).ToString().Contains(LastSearchString) Then
-                            BinLinkValuesListBox.Items.RemoveAt(LinkIndex)
+                            Invoke(New Action(Sub() BinLinkValuesListBox.Items.RemoveAt(LinkIndex)))
                         Else
                             LinkIndex = LinkIndex + 1
                         End If
@@ -191,7 +207,7 @@ Partial Public Class UCDBBinLinkForm
                                         Continue While
                                     End If
                                 End If
-                                BinLinkValuesListBox.Items.Add(AllLinks)
+                                Invoke(New Action(Sub() BinLinkValuesListBox.Items.Add(AllLinks)))
                             End If
                         End If
                     End If
@@ -294,7 +310,12 @@ Partial Public Class UCDBBinLinkForm
 
     Private Sub UCDBBinLinkForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         e.Cancel = False
-        ' Closing only hides the form, which stops the worker through VisibleChanged.
+        ' Hiding first stops the worker through VisibleChanged; the form then closes and is
+        ' disposed, and the link form makes a new one at the next Show Bins.
         Me.Visible = False
+    End Sub
+
+    Private Sub SearchTextBox_TextChanged(sender As Object, e As EventArgs) Handles SearchTextBox.TextChanged
+        _SearchText = SearchTextBox.Text
     End Sub
 End Class

@@ -449,6 +449,8 @@ Partial Friend Class UCDBLinkForm
                         ' Only a No answer is recorded. The list only grows, so a declined plan is
                         ' not asked about again while the add-in stays loaded.
                         AddToStrDynamicArray(TestPlanName, OutOfDateUntabedSheetNames)
+                    Else
+                        UCDBLinkData.AddUCDBLinkRecord(TestPlanName)
                     End If
                 End If
             End If
@@ -497,8 +499,7 @@ Partial Friend Class UCDBLinkForm
             Next
             ' "Testplan" is always added last, whatever the enable flags say. Because disabled
             ' types are skipped, a list position equals the CoverageTypes index only when every
-            ' earlier type is enabled. The SelectedIndex checks against fixed numbers in this form
-            ' match CoverageTypes positions only in that case.
+            ' earlier type is enabled, so the form compares the selected item's text instead.
             CoverageTypeListBox.Items.Add("Testplan")
 
             LinkValuesListBox.Items.Clear()
@@ -652,7 +653,7 @@ Partial Friend Class UCDBLinkForm
                 UpdateStatusStripLabel(GetErrorMsg(ErrorMsgEnum.show_bins_ignored_no_scope_selected))
                 Exit Sub
             End If
-            If CoverageTypeListBox.SelectedIndex = 7 AndAlso Not FullPathCheckBox.Checked Then 'du link path option must be selected if du is selected. 
+            If CoverageTypeListBox.SelectedItem.ToString <> AddInGlobalVariables.CoverageTypes(7) AndAlso Not FullPathCheckBox.Checked Then 'link path option must be selected for every type but du.
                 UpdateStatusStripLabel(GetErrorMsg(ErrorMsgEnum.show_bins_ignored_full_path_must_be_selected))
                 Exit Sub
             End If
@@ -695,14 +696,14 @@ Partial Friend Class UCDBLinkForm
             For SelectedScope As Integer = 0 To LinkValuesListBox.SelectedItems.Count - 1
                 ScopeString = LinkValuesListBox.SelectedItems(SelectedScope).ToString
 
-                ' For list positions 3, 4 and 5, "," and ":" become "/". For example, "a,b:c" is
-                ' sent as "a/b/c".
-                If CoverageTypeListBox.SelectedIndex = 3 OrElse CoverageTypeListBox.SelectedIndex = 4 OrElse CoverageTypeListBox.SelectedIndex = 5 Then
+                ' For CoverGroup, CoverPoint and Cross, "," and ":" become "/". For example, "a,b:c"
+                ' is sent as "a/b/c".
+                If CoverageTypeListBox.SelectedItem.ToString = AddInGlobalVariables.CoverageTypes(3) OrElse CoverageTypeListBox.SelectedItem.ToString = AddInGlobalVariables.CoverageTypes(4) OrElse CoverageTypeListBox.SelectedItem.ToString = AddInGlobalVariables.CoverageTypes(5) Then
                     ScopeString = ScopeString.Replace(",", "/")
                     ScopeString = ScopeString.Replace(":", "/")
                 End If
 
-                If CoverageTypeListBox.SelectedIndex = 7 Then
+                If CoverageTypeListBox.SelectedItem.ToString = AddInGlobalVariables.CoverageTypes(7) Then
                     BinCommand = "getbinlinks -du " + """" + ScopeString + """"
                 Else
                     BinCommand = "getbinlinks -path " + """" + ScopeString + """"
@@ -723,7 +724,7 @@ Partial Friend Class UCDBLinkForm
             ' Any file in the bins folder counts as a successful extraction.
             If Directory.GetFiles(BinPath, "*").Length Then
                 UpdateStatusStripLabel("Loading Bin Links...............", False)
-                If BinDialog Is Nothing Then
+                If BinDialog Is Nothing OrElse BinDialog.IsDisposed Then 'closing the bin dialog, not Done, disposes it
                     BinDialog = New UCDBBinLinkForm
                 End If
                 BinDialog.SetValues(SheetName, AddInGlobalVariables.TmpPath + "\bins", UCDBLinkData.UCDBFilePath)

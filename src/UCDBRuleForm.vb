@@ -661,12 +661,15 @@ Partial Class UCDBRuleForm
                         FillComboBoxFromFile(ComboBox4, UCDBLinkData.LinkDirectory + "\AllTestAttr")
                     ElseIf (ComboBox1.SelectedIndex = 1) Then
                         FillComboBoxFromFile(ComboBox2, TestFile)
+                        If Not (String.IsNullOrEmpty(TestName)) Then
+                            ComboBox2.Text = TestName
+                        End If
                         If Not (String.IsNullOrEmpty(ComboBox2.Text)) Then
                             FillComboBoxFromFile(ComboBox3, UCDBLinkData.LinkDirectory + "\Test_" + ComboBox2.Text)
                         End If
                     End If
                 ElseIf (TypeComboBox.SelectedIndex = 3) Then 'Customized for Object Covered 
-                    FillTestNumComboBox(ComboBox2)
+                    FillTestNumComboBox(ComboBox3)
                 End If
             End If
 

@@ -18,6 +18,7 @@ Public Class LinkFormsTests
         TypeRows("Testplan", 6, 2, "!|note|||||", "2|Section 2||||1|100")
         Dim Ucdb As String = TestFile("forms.ucdb")
         File.WriteAllText(Ucdb, "du alu" & vbLf & "instance /top/alu0|alu" & vbLf & "test smoke" & vbLf & "testattr SEED|7" & vbLf &
+                          "test nightly" & vbLf & "testattr MODE|fast" & vbLf &
                           "item CoverGroup|/top/alu0/cg_ops|75|4" & vbLf & "bin bins|add|3" & vbLf & "bin illegal_bins|div0|0" & vbLf &
                           "item CoverGroup|/top/alu0/cg_mode|0|2" & vbLf & "item Assertion|/top/alu0/a_ovf|100|1")
         PressButton("CreateLinkButton", FileName(Ucdb))
@@ -37,8 +38,15 @@ Public Class LinkFormsTests
         Return DirectCast(Shown.Controls.Find(Name, True).Single(), T)
     End Function
 
+    ''' <summary>The items of a list or combo box.</summary>
     Private Shared Function Listed(Shown As Form, Name As String) As String
-        Return String.Join("|", Part(Of ListBox)(Shown, Name).Items.Cast(Of Object)())
+        Dim Box As Object = Part(Of Control)(Shown, Name)
+        Return String.Join("|", CType(Box.Items, Collections.IEnumerable).Cast(Of Object)())
+    End Function
+
+    ''' <summary>The sheet that a link or rule form read when it was last activated.</summary>
+    Private Shared Function SheetOf(Shown As Form) As String
+        Return CStr(Shown.GetType().GetField("SheetName", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Shown))
     End Function
 
     ''' <summary>Lets the forms' message loop, threads and timers run until the condition holds.</summary>
@@ -74,6 +82,18 @@ Public Class LinkFormsTests
         Assert.Empty(Answer(Sub() Press(Form, "Add")))
         Assert.Equal("-format " & Part(Of ComboBox)(Form, "FormatComboBox").Text & " ""sub.xml""|XML", Cell("Testplan", 7, 5) & "|" & Cell("Testplan", 7, 6))
         Form.Close()
+
+        ' The coverage changed after the links were extracted: Yes to the question re-extracts them.
+        Dim Record As New UCDBLinkRecord
+        Record.GetUCDBLinkRecord("Testplan")
+        File.AppendAllText(Record.UCDBFilePath, vbLf & "item CoverGroup|/top/alu0/cg_new|0|1")
+        File.SetLastWriteTime(Record.UCDBFilePath, New Date(2020, 1, 1))
+        PressButton("AddLinkButton")
+        Form = Application.OpenForms.OfType(Of UCDBLinkForm)().Single()
+        Part(Of ListBox)(Form, "CoverageTypeListBox").SelectedItem = "CoverGroup"
+        Dim Said = Answer(Sub() WaitFor(Function() Listed(Form, "LinkValuesListBox") = "cg_ops|cg_mode|cg_new"), Click("Yes"), FileName(Record.UCDBFilePath))
+        Assert.StartsWith("Links Data Out of Date", Said(0))
+        Form.Close()
     End Sub
 
     <Fact>
@@ -93,6 +113,46 @@ Public Class LinkFormsTests
         Assert.Empty(Answer(Sub() Press(Bins, "Add")))
         Assert.Equal("/top/alu0/cg_ops/add|Bin", Cell("Testplan", 4, 5) & "|" & Cell("Testplan", 4, 6))
         Bins.Close()
+
+        ' The closed bin form is made anew; a design unit needs no full path.
+        Part(Of CheckBox)(Form, "FullPathCheckBox").Checked = False
+        Part(Of ListBox)(Form, "CoverageTypeListBox").SelectedItem = "DU"
+        WaitFor(Function() Listed(Form, "LinkValuesListBox") = "alu")
+        Part(Of ListBox)(Form, "LinkValuesListBox").SelectedIndex = 0
+        Assert.Empty(Answer(Sub() Press(Form, "Show Bins")))
+        Bins = Application.OpenForms.OfType(Of UCDBBinLinkForm)().Single()
+        Part(Of ListBox)(Bins, "BinTypeListBox").SelectedItem = "bins"
+        WaitFor(Function() Listed(Bins, "BinLinkValuesListBox") = "/top/alu0/cg_ops/add")
+        ' A dozen searches, typed letter by letter while the form paints and its list is filled.
+        Dim Search As TextBox = Part(Of TextBox)(Bins, "SearchTextBox")
+        For Each Typed In {"/top/alu0", "cg_ops/add", "alu0/cg", "/top/alu0/cg_ops/add", "ops/add", "/top", "alu0/cg_ops",
+                           "cg_ops/a", "/top/alu0/cg_ops", "0/cg_ops/ad", "top/alu0/cg", "add"}
+            Search.Text = ""
+            For Each Letter In Typed
+                Search.SelectedText = Letter
+                Bins.Refresh()
+                Application.DoEvents()
+            Next
+        Next
+        WaitFor(Function() Listed(Bins, "BinLinkValuesListBox") = "/top/alu0/cg_ops/add")
+        Bins.Close()
+        Form.Close()
+    End Sub
+
+    <Fact>
+    Sub ShowBinsOnADesignUnitWhenSettingsHideCodeCoverage()
+        Dim App As Excel.Application = LinkedPlan()
+        PressButton("SettingsButton", Sub(Shown)
+                                          DirectCast(Shown, SettingsEditorForm).CodeCoverageCheckBox.Checked = False
+                                          Press(Shown, "Ok")
+                                      End Sub)
+        App.ActiveSheet.Range("E4").Select()
+        Dim Form As UCDBLinkForm = LinkForm("DU", "alu")
+        Part(Of ListBox)(Form, "LinkValuesListBox").SelectedIndex = 0
+        Press(Form, "Show Bins")
+        Dim Bins As UCDBBinLinkForm = Application.OpenForms.OfType(Of UCDBBinLinkForm)().Single()
+        Assert.Equal("bins|illegal_bins", String.Join("|", Listed(Bins, "BinTypeListBox").Split("|"c).OrderBy(Function(K) K)))
+        Bins.Close()
         Form.Close()
     End Sub
 
@@ -105,8 +165,7 @@ Public Class LinkFormsTests
         Press(Form, "Add Rule")
         Dim Rule As UCDBRuleForm = Application.OpenForms.OfType(Of UCDBRuleForm)().Single()
         ' The rule form reads the sheet and its link record when it is activated.
-        Dim RuleSheet As Reflection.FieldInfo = GetType(UCDBRuleForm).GetField("SheetName", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        WaitFor(Function() CStr(RuleSheet.GetValue(Rule)) = "Testplan")
+        WaitFor(Function() SheetOf(Rule) = "Testplan")
         Assert.Equal("Coverage", Part(Of ComboBox)(Rule, "TypeComboBox").Text)
         Assert.Empty(Answer(Sub() Press(Rule, "Add")))
         Assert.Equal("COVERAGE:RECURSIVE:DU:TOTAL:s:alu|Rule", Cell("Testplan", 4, 5) & "|" & Cell("Testplan", 4, 6))
@@ -116,6 +175,24 @@ Public Class LinkFormsTests
         Dim Said = Answer(Sub() Press(Rule, "Add"))
         Assert.StartsWith("Rule Error: Fill in the value of", Said.Single())
         Assert.Null(Cell("Testplan", 5, 5))
+        Rule.Close()
+
+        ' A test chosen in the link form stays chosen once the rule form has read its sheet.
+        Part(Of ListBox)(Form, "CoverageTypeListBox").SelectedItem = "Test"
+        WaitFor(Function() Listed(Form, "LinkValuesListBox") = "smoke|nightly")
+        Part(Of ListBox)(Form, "LinkValuesListBox").SelectedItem = "nightly"
+        Press(Form, "Add Rule")
+        Rule = Application.OpenForms.OfType(Of UCDBRuleForm)().Single()
+        WaitFor(Function() SheetOf(Rule) = "Testplan")
+        Assert.Equal("nightly|MODE", Part(Of ComboBox)(Rule, "ComboBox2").Text & "|" & Listed(Rule, "ComboBox3"))
+        ' Object covered keeps its operators after a sheet change of the plan; the test count is refilled.
+        Part(Of ComboBox)(Rule, "TypeComboBox").Text = "Object Covered"
+        PressButton("AddTabButton", NameAndOk("Second"))
+        ' The user comes back to the rule form from the new sheet (a window manager does not
+        ' activate a window that is already active).
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Rule, {EventArgs.Empty})
+        Assert.Equal("Second", SheetOf(Rule))
+        Assert.Equal("Less Than|0|1|2", Part(Of ComboBox)(Rule, "ComboBox2").Text & "|" & Listed(Rule, "ComboBox3"))
         Rule.Close()
         Form.Close()
     End Sub
