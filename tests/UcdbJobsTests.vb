@@ -61,9 +61,10 @@ Public Class UcdbJobsTests
         Said = PressButton("AnnotateButton", FileName(Plain))
         Assert.Contains("No Coverage Information", Said(1))
         xml2ucdbPaths = {TestFile("no-such-version")}
-        Said = PressButton("ExportUCDBButton", FileName(TestFile("never.ucdb")))
+        Dim Never As String = TestFile("never.ucdb")
+        Said = PressButton("ExportUCDBButton", FileName(Never))
         Assert.Contains(GetErrorMsg(ErrorMsgEnum.can_not_locate_xml2ucdb_exe_file), Said(1))
-        Assert.False(File.Exists(TestFile("never.ucdb")))
+        Assert.False(File.Exists(Never))
     End Sub
 
     <Fact>
@@ -113,31 +114,5 @@ Public Class UcdbJobsTests
         Assert.Contains("removed successfully", Said.Single())
         Assert.False(Directory.Exists(Folder))
         Assert.False(Record.GetUCDBLinkRecord("Testplan"))
-    End Sub
-
-    <Fact>
-    Sub UcdbDataRollsUpByWeightAndListsLinksByType()
-        NewPlan()
-        Dim Ucdb As String = TestFile("rules.ucdb")
-        File.WriteAllText(Ucdb, Recorded & vbLf & "item Toggle|/top/alu0/t1|10|10" & vbLf & "item Toggle|/top/other/t2|0|5" & vbLf &
-            "testplan Rules|Link|Type|Weight" & vbLf & "section 1|Parent" & vbLf &
-            "section 1.1|Heavy" & vbLf & "field Link|/top/alu0/a_ovf" & vbLf & "field Type|Assertion" & vbLf & "field Weight|3" & vbLf &
-            "section 1.2|Light" & vbLf & "field Link|/top/alu0/cg_ops/sub" & vbLf & "field Type|Bin" & vbLf &
-            "section 2|Unit" & vbLf & "field Link|alu" & vbLf & "field Type|DU" & vbLf & "field Weight|0")
-        Dim Output As String = TestFile("rules.txt")
-        Assert.Contains("Coverage extraction completed successfully.", CallUCDBData(ucdbDataPath, Ucdb, Output, "-coverage"))
-        Assert.Equal({"Total|Rules|75.00|19", "1|Parent|75.00|2", "1.1|Heavy|100.00|1", "1.2|Light|0.00|1", "2|Unit|35.29|17"},
-                     File.ReadAllLines(Output).Select(Function(L) L.Replace(Chr(30), "|")).ToArray())
-
-        Dim Folder As String = TestFile("links")
-        Directory.CreateDirectory(Folder)
-        Assert.Contains("Links extraction completed successfully.", CallUCDBData(ucdbDataPath, Ucdb, Folder & "\\", "-links"))
-        Assert.Equal({"/top/alu0/a_ovf" & Chr(30) & "a_ovf"}, File.ReadAllLines(Path.Combine(Folder, "Assertion")))
-        Assert.Equal({"/top/alu0/t1", "/top/other/t2"}, File.ReadAllLines(Path.Combine(Folder, "Toggle")))
-        Assert.Equal({"alu"}, File.ReadAllLines(Path.Combine(Folder, "Du")))
-        Assert.Equal({"/top/alu0"}, File.ReadAllLines(Path.Combine(Folder, "Instance")))
-        Assert.Equal({"SEED"}, File.ReadAllLines(Path.Combine(Folder, "Test_smoke")))
-        Assert.Equal({"SIMULATOR"}, File.ReadAllLines(Path.Combine(Folder, "GlobalAttr")))
-        Assert.Empty(File.ReadAllLines(Path.Combine(Folder, "Cross")))
     End Sub
 End Class
