@@ -641,6 +641,7 @@ Partial Friend Class UCDBLinkForm
     End Sub
 
     Private Sub ShowBinsButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowBinsButton.Click
+        Dim SelectedType As String
         Dim BinPath As String
         Dim ReportPath As String = Nothing
 
@@ -653,7 +654,8 @@ Partial Friend Class UCDBLinkForm
                 UpdateStatusStripLabel(GetErrorMsg(ErrorMsgEnum.show_bins_ignored_no_scope_selected))
                 Exit Sub
             End If
-            If CoverageTypeListBox.SelectedItem.ToString <> AddInGlobalVariables.CoverageTypes(7) AndAlso Not FullPathCheckBox.Checked Then 'link path option must be selected for every type but du.
+            SelectedType = CoverageTypeListBox.SelectedItem.ToString
+            If SelectedType <> AddInGlobalVariables.CoverageTypes(7) AndAlso Not FullPathCheckBox.Checked Then 'link path option must be selected for every type but du.
                 UpdateStatusStripLabel(GetErrorMsg(ErrorMsgEnum.show_bins_ignored_full_path_must_be_selected))
                 Exit Sub
             End If
@@ -698,12 +700,12 @@ Partial Friend Class UCDBLinkForm
 
                 ' For CoverGroup, CoverPoint and Cross, "," and ":" become "/". For example, "a,b:c"
                 ' is sent as "a/b/c".
-                If CoverageTypeListBox.SelectedItem.ToString = AddInGlobalVariables.CoverageTypes(3) OrElse CoverageTypeListBox.SelectedItem.ToString = AddInGlobalVariables.CoverageTypes(4) OrElse CoverageTypeListBox.SelectedItem.ToString = AddInGlobalVariables.CoverageTypes(5) Then
+                If SelectedType = AddInGlobalVariables.CoverageTypes(3) OrElse SelectedType = AddInGlobalVariables.CoverageTypes(4) OrElse SelectedType = AddInGlobalVariables.CoverageTypes(5) Then
                     ScopeString = ScopeString.Replace(",", "/")
                     ScopeString = ScopeString.Replace(":", "/")
                 End If
 
-                If CoverageTypeListBox.SelectedItem.ToString = AddInGlobalVariables.CoverageTypes(7) Then
+                If SelectedType = AddInGlobalVariables.CoverageTypes(7) Then
                     BinCommand = "getbinlinks -du " + """" + ScopeString + """"
                 Else
                     BinCommand = "getbinlinks -path " + """" + ScopeString + """"
