@@ -48,6 +48,7 @@ Module AddInManagment
         ' The cache goes under the Public profile folder. If that value is missing, the system
         ' drive root is used instead.
         Dim PublicDoc As String = GetKeyValue(ProfList, "Public")
+        CloseRegKey(ProfList)
         If String.IsNullOrEmpty(PublicDoc) Then
             TmpPath = GetEnvVariable("SystemDrive") + "\DrabeTraCache"
         Else
@@ -75,6 +76,7 @@ Module AddInManagment
             Settings = GetIntKeyValue(DalrefenAddInReg, "Settings")
             DefaultUCDBVer = GetIntKeyValue(DalrefenAddInReg, "DefaultUCDBVer")
             xml2ucdbAddOptions = GetKeyValue(DalrefenAddInReg, "AddOptions")
+            CloseRegKey(DalrefenAddInReg)
         End If
 
         'Reading xml2ucdb versions

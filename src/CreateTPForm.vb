@@ -610,7 +610,8 @@ Partial Friend Class CreateTPForm
                 ' Down back off, so this call must come before them.
                 UpdateTPColumnsButtons(Not IsTitleSelected)
 
-                If TPColumnsListBox.GetSelected(2) Then
+                ' With only Section and Title left there is no third row to look at.
+                If TPColumnsListBox.Items.Count > 2 AndAlso TPColumnsListBox.GetSelected(2) Then
                     UpColumnOrderButton.Enabled = False
                 End If
 

@@ -459,10 +459,9 @@ Module EditorSupport
         Dim CurSectionLoc As SecLoc
         Dim PrevSectionLoc As SecLoc
         Dim CopyWithoutRecordingUndo As Boolean = True
-        ' Chr(64 + n) maps column 1 to "A". A Char holds one letter, so these ranges assume both
-        ' columns lie within A to Z.
-        Dim SectionStartColHeader As Char = Chr(64 + AddInGlobalVariables.TPStartColumn)
-        Dim SectionEndColHeader As Char = Chr(64 + AddInGlobalVariables.TPLastColumn)
+        ' The column letters of the plan's first and last columns, e.g. "B" and "AC".
+        Dim SectionStartColHeader As String = TestplanSupport.GetColumnString(AddInGlobalVariables.TPStartColumn)
+        Dim SectionEndColHeader As String = TestplanSupport.GetColumnString(AddInGlobalVariables.TPLastColumn)
 
         'locate current section (what will be swaped with the previous section) to locate the previous section 
         ' and the current section pointed by spreadsheet cursor

@@ -203,11 +203,14 @@ Friend Module ExcelObjectsHandlers
     
     'Deletes a sheet without giving the confirmation dialog (DisplayAlerts is turned off and then back on after deleting the sheet). No error reported.
     Public Sub DeleteSheetSilently(SheetName As String)
-        ' There is no Try and no culture switch here, so a missing sheet raises to the caller.
-        ' Only worksheets are searched, not chart sheets.
+        ' There is no Catch and no culture switch here, so a missing sheet raises to the caller,
+        ' with the alerts turned back on. Only worksheets are searched, not chart sheets.
         ExcelApplication.DisplayAlerts = False
-        ExcelApplication.Worksheets.Item(SheetName).Delete()
-        ExcelApplication.DisplayAlerts = True
+        Try
+            ExcelApplication.Worksheets.Item(SheetName).Delete()
+        Finally
+            ExcelApplication.DisplayAlerts = True
+        End Try
     End Sub
 
     'Sets a cell value (returns true for success)
@@ -350,9 +353,9 @@ Friend Module ExcelObjectsHandlers
 
     'Inserts a column (returns true for success)
     Public Function InsertColumn( SheetName As String, newRowLoc As Long) As Boolean
-        ' Maps a column number to one letter, so 1 gives "A" and 3 gives "C:C" below. Only 1 to 26
-        ' map to A to Z. This runs before the Try and before the location check.
-        Dim newColumnLoc As Char = Chr(CInt(64 + newRowLoc))
+        ' Maps a column number to its letters, so 3 gives "C:C" below and 28 gives "AB:AB". A
+        ' number below 1 gives "--", which the location check below refuses.
+        Dim newColumnLoc As String = TestplanSupport.GetColumnString(CInt(newRowLoc))
 
         Try
             SetUSCultureInfo()

@@ -100,7 +100,7 @@ Module ExportXML
             End Try
             TagStr = AddTabs(4) & "<Cell>" & Convert2XMLstring(TempStr) & "</Cell>"
             If WriteColumnNameComment Then
-                ' Header names are added as comments only on the first data row of each sheet.
+                ' Header names are added as comments only on the first written data row of each sheet.
                 TagStr = TagStr & " " & AddXMLComment(Convert2XMLstring(GetCellValue(SheetName, TPStartRow, i)))
             End If
             XMLStream.WriteLine(TagStr)
@@ -147,7 +147,8 @@ Module ExportXML
             XMLStream.WriteLine(AddTabs(3) & AddXMLComment(TabName))
             For RowLoc = TPStartRow + 1 To TPLastRow
                 WriteSection(TabName, RowLoc, LinkCol, TypeCol, WeightCol, GoalCol, TPStartWrite, ReplaceRelativePaths)
-                TPStartWrite = False
+                ' A commented-out row is not written, so the header comments go with the next row.
+                TPStartWrite = TPStartWrite AndAlso GetCellValue(TabName, RowLoc, TPStartColumn) = "!"
             Next RowLoc
             TabData.TabNum += 1
             TabName = GetTabName(TabData)

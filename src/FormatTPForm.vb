@@ -99,9 +99,9 @@ Friend Class FormatTPForm
                 CellRow = CellRow + 1
             End While
 
-            ' Chr(64 + n) maps 1 to "A" and 3 to "C"; only single letters are produced.
-            StartColumnTextBox.Text = Chr(64 + StartRow)
-            LastColumnTextBox.Text = Chr(64 + LastColumn)
+            ' Column numbers are shown as letters: 1 gives "A", 3 gives "C" and 27 gives "AA".
+            StartColumnTextBox.Text = TestplanSupport.GetColumnString(StartRow)
+            LastColumnTextBox.Text = TestplanSupport.GetColumnString(LastColumn)
             StartRowTextBox.Text = StartColumn
             LastRowTextBox.Text = LastRow
 
@@ -130,14 +130,14 @@ Friend Class FormatTPForm
     End Function
 
     ''' <summary>
-    ''' Digits give the number directly. Otherwise only the first letter counts, case-insensitive:
-    ''' "c" gives 3 and "AB" gives 1. An empty string throws on TextBoxVal(0).
+    ''' Digits give the number directly. Otherwise the letters give the column, case-insensitive:
+    ''' "c" gives 3 and "AB" gives 28.
     ''' </summary>
     Private Function GetColumnNum(ByVal TextBoxVal As String) As Integer
         If (IsNumeric(TextBoxVal)) Then
             GetColumnNum = Integer.Parse(TextBoxVal)
         Else
-            GetColumnNum = (AscW(UCase(TextBoxVal(0))) - 64)
+            GetColumnNum = TestplanSupport.GetColumnNum(UCase(TextBoxVal))
         End If
 
     End Function

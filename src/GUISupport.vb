@@ -15,20 +15,22 @@ Module GUISupport
     ''' depends on the form.
     ''' </summary>
     Function NewColumnNameFunction() As String
-        Dim NewColumnNameFormIstance As New NewColumnNameForm
+        Using NewColumnNameFormIstance As New NewColumnNameForm
 
-        NewColumnNameFormIstance.ShowDialog()
+            NewColumnNameFormIstance.ShowDialog()
 
-        Return NewColumnNameFormIstance.NewColumnName
+            Return NewColumnNameFormIstance.NewColumnName
+        End Using
 
     End Function
 
     Function NewTabNameFunction() As String
-        Dim NewTabFormIstance As New NewTabForm
+        Using NewTabFormIstance As New NewTabForm
 
-        NewTabFormIstance.ShowDialog()
+            NewTabFormIstance.ShowDialog()
 
-        Return NewTabFormIstance.NewTabName
+            Return NewTabFormIstance.NewTabName
+        End Using
 
     End Function
 
@@ -46,6 +48,7 @@ Module GUISupport
         If RetVal = Windows.Forms.DialogResult.OK Then
             SelectColor = ColorDlgInstance.Color
         End If
+        ColorDlgInstance.Dispose()
 
     End Function
 

@@ -89,9 +89,9 @@ Module GeneralSupportFunctions
 
     End Function
 
-    Private Sub EnableAddInButton(ButtonString As String, ButtonFlag As Boolean)
+    Private Sub EnableAddInButton(ButtonString As String, ButtonFlag As Integer)
 
-        If Not (ButtonsEnableFalg & ButtonFlag) Then
+        If (ButtonsEnableFalg And ButtonFlag) = 0 Then
             ButtonsEnableFalg = ButtonsEnableFalg + ButtonFlag
 
             ExcelRibbon.InvalidateControl(ButtonString)
@@ -99,9 +99,9 @@ Module GeneralSupportFunctions
 
     End Sub
 
-    Private Sub DisableAddInButton(ButtonString As String, ButtonFlag As Boolean)
+    Private Sub DisableAddInButton(ButtonString As String, ButtonFlag As Integer)
 
-        If Not (ButtonsEnableFalg & ButtonFlag) Then
+        If (ButtonsEnableFalg And ButtonFlag) <> 0 Then
             ButtonsEnableFalg = ButtonsEnableFalg - ButtonFlag
 
             ExcelRibbon.InvalidateControl(ButtonString)
@@ -200,6 +200,7 @@ Module GeneralSupportFunctions
         Else
             OpenFile = OpenFileDlgInstance.FileName
         End If
+        OpenFileDlgInstance.Dispose()
 
     End Function
 
@@ -225,6 +226,7 @@ Module GeneralSupportFunctions
             FilterIndex = SaveFileDlgInstance.FilterIndex
             SaveFile = SaveFileDlgInstance.FileName
         End If
+        SaveFileDlgInstance.Dispose()
 
     End Function
 

@@ -135,9 +135,9 @@ Module ImportTP
                     End If
                 End If
                 ' Cells over the 32767-character limit are not written; their reference is
-                ' recorded instead, so column 3 on row 5 gives C5.
+                ' recorded instead, each followed by a space, so column 3 on row 5 gives "C5 ".
                 If AttrCellsValues(Ind).Length > 32767 Then
-                    CallBackData.CellExceededMaxCharCount = CallBackData.CellExceededMaxCharCount & Chr(ColumnIndex + 64) & CallBackData.RowIndex
+                    CallBackData.CellExceededMaxCharCount = CallBackData.CellExceededMaxCharCount & GetColumnString(ColumnIndex) & CallBackData.RowIndex & " "
                 Else
                     ' The first data column gets a leading apostrophe so Excel keeps the value as
                     ' text instead of converting it.

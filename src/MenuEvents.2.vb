@@ -119,8 +119,9 @@ Partial Module MenuEvents
             ' the registry.
             If (SelectUCDBversion <> DefaultUCDBVer) Then
                 DefaultUCDBVer = SelectUCDBversion
-                Dim regKey As RegistryKey = OpenLocalMachineRegKey("SOFTWARE\MiroTra\Dalrefen Testplan Tracking Excel AddIn\", True)
+                Dim regKey As RegistryKey = OpenDalrefenAddInReg(True)
                 SetKeyValue(regKey, "DefaultUCDBVer", DefaultUCDBVer, RegistryValueKind.DWord)
+                CloseRegKey(regKey)
             End If
 
             ' xml2ucdbFilePath equals no string if cancel is pressed

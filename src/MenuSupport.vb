@@ -212,7 +212,7 @@ Module MenuSupport
     ''' <remarks></remarks>
     Public Function ParseDataFile(ByVal DataFilePath As String, ByVal CallBackFunc As CallBack, _
                                         ByRef UserData As Object) As Boolean
-        Dim sr As StreamReader
+        Dim sr As StreamReader = Nothing
         Try
             sr = New StreamReader(DataFilePath)
             While (Not sr.EndOfStream)
@@ -229,6 +229,7 @@ Module MenuSupport
             Return True
 
         Catch
+            If sr IsNot Nothing Then sr.Close()
             Return False
         End Try
     End Function
@@ -248,15 +249,17 @@ Module MenuSupport
 
             ' Create a temporary batch file that holds the command/s to run.
             Cmdbat = TmpPath & "\cmd.bat"
-            writer = New StreamWriter(Cmdbat)
             ' This changes the current directory of the whole host process, not only the batch,
-            ' and it is not set back afterwards.
+            ' and it is not set back afterwards. It comes first, so a folder that is missing
+            ' leaves no batch file open.
             System.IO.Directory.SetCurrentDirectory(WorkingDirectory)
+            writer = New StreamWriter(Cmdbat)
 
             ' now build the commands and write them to the batch file
             If (Not String.IsNullOrEmpty(RedirectOutputFile)) Then
-                ' The ">" redirects only standard output.
-                CommandLine = CommandLine & " > " & RedirectOutputFile
+                ' The ">" redirects only standard output. The file is quoted, so a path with
+                ' spaces stays one name.
+                CommandLine = CommandLine & " > """ & RedirectOutputFile & """"
             End If
             writer.Write(CommandLine)
             writer.Close()
@@ -300,12 +303,14 @@ Module MenuSupport
             If (ExeProc.Start()) Then
                 Dim StdOut, StdErr As String
 
+                ' Both pipes are drained while the process runs, standard error on a task of its
+                ' own, so a child that fills either pipe never waits on this side.
+                Dim StdErrRead As System.Threading.Tasks.Task(Of String) = ExeProc.StandardError.ReadToEndAsync()
+                StdOut = ExeProc.StandardOutput.ReadToEnd()
+                StdErr = StdErrRead.Result
+
                 ' ensure the Process has completed
                 ExeProc.WaitForExit()
-
-                ' get stdout first as stderror is rarely filled.
-                StdOut = ExeProc.StandardOutput.ReadToEnd()
-                StdErr = ExeProc.StandardError.ReadToEnd()
                 ' The result is standard output plus error text, or the error text alone when
                 ' output is empty.
                 If String.IsNullOrEmpty(StdOut) Then
@@ -317,7 +322,10 @@ Module MenuSupport
                 RunCommand = GetErrorMsg(ErrorMsgEnum.failed_to_run_executable, Path.GetFileName(ExcutableFileName), Nothing, Nothing)
             End If
         Catch ex As Exception
-            RunCommand = Nothing
+            ' A program that cannot be started gets the same message as one that does not start.
+            RunCommand = GetErrorMsg(ErrorMsgEnum.failed_to_run_executable, Path.GetFileName(ExcutableFileName), Nothing, Nothing)
+        Finally
+            ExeProc.Dispose()
         End Try
     End Function
 

@@ -120,6 +120,7 @@ Friend Class SettingsEditorForm
             SetKeyValue(ExcelRegKey, "ChildXMLFilesPath", AddInGlobalVariables.ChildXMLFilesPath, Microsoft.Win32.RegistryValueKind.String)   'Store the path to XML file location
             SetKeyValue(ExcelRegKey, "xml2ucdbIniFilePath", AddInGlobalVariables.Customizedxml2ucdbIniFilePath, Microsoft.Win32.RegistryValueKind.String) 'Store the path to optional xml2ucdb INI file
             SetKeyValue(ExcelRegKey, "AddOptions", AddInGlobalVariables.xml2ucdbAddOptions, Microsoft.Win32.RegistryValueKind.String) 'Store additional options for xml2ucdb command line
+            CloseRegKey(ExcelRegKey)
 
             AddInManagment.UpdateSettingsVar()
             Me.Close()

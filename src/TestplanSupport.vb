@@ -219,10 +219,8 @@ FTP_Found:
         ClaimsColorToggle = ((Settings And 16) <> 0)
         PredicateColorToggle = ((Settings And 128) <> 0)
 
-        ' Chr(64 + n) gives a column letter only for columns 1 to 26, so the table must end by
-        ' column Z.
-        StartColLetter = Chr(64 + TPStartColumn)
-        EndColLetter = Chr(64 + TPLastColumn)
+        StartColLetter = GetColumnString(TPStartColumn)
+        EndColLetter = GetColumnString(TPLastColumn)
 
         CurrentXlRange = GetRange(SheetName, StartColLetter & TPStartRow & ":" & EndColLetter & TPLastRow)
         SetRangeBorderStyle(CurrentXlRange)
@@ -248,7 +246,7 @@ FTP_Found:
         PrevColor = ColorOne
         For idx = TPStartColumn To TPLastColumn
 
-            ColLetter = Chr(idx + 64)
+            ColLetter = GetColumnString(idx)
             ' PrevColor advances only when a column is filled, so filled columns go ColorOne,
             ' ColorTwo, ColorOne and so on. CheckAutoColorSettings = False forces the fill
             ' regardless of bit 128.
@@ -629,7 +627,7 @@ FTP_Found:
         ' On the active sheet, the table bounds from the last located plan are used as they are.
         If GetActiveSheetName() <> SheetName Then
             If Not LocateTestPlan(SheetName, False) Then
-                Return False
+                Return Nothing
 
             End If
 

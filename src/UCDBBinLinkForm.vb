@@ -71,12 +71,12 @@ Partial Public Class UCDBBinLinkForm
         Dim FileEntry As String
 
         StripStatusLabel.Text = ""
-        ' Each file in the bin link directory stands for one bin type and is listed by its name
-        ' without extension.
+        ' Each file in the bin link directory stands for one bin type and is listed by its file
+        ' name, which the selected type's path is built from.
         FileEntries = Directory.GetFiles(_BinLinkDirPath, "*")
 
         For Each FileEntry In FileEntries
-            BinTypeListBox.Items.Add(Path.GetFileNameWithoutExtension(FileEntry))
+            BinTypeListBox.Items.Add(Path.GetFileName(FileEntry))
         Next
 
         If BinTypeListBox.Items.Count > 0 Then
@@ -295,8 +295,10 @@ Partial Public Class UCDBBinLinkForm
                 End If
             Else
                 If _AddBinLinksThread IsNot Nothing Then
-                    ' The search text and list are reset so the next show starts empty.
+                    ' The search text and list are reset so the next show starts empty, once the
+                    ' worker has stopped.
                     _AddBinLinksThread.Abort()
+                    _AddBinLinksThread.Join()
                     _AddBinLinksThread = Nothing
                     SearchTextBox.Text = ""
                     ClearLinkValuesListBox()

@@ -178,9 +178,9 @@ Partial Friend Class UCDBLinkForm
                         UseList = False
                         NeedsWork = True
                     Else
-                        ' CurrentLinkFilePath is left unchanged here. This branch therefore runs
-                        ' again on every pass, clearing the list, until a readable file is
-                        ' selected.
+                        ' The missing file is taken as the current one, so this message is shown
+                        ' once and not again on every pass over later messages.
+                        CurrentLinkFilePath = LinkFilePath
                         UpdateStatusStripLabel("Couldn't find cache link files. Try to remove coverage link and relink your testplan.", False)
                     End If
                 End If
@@ -470,7 +470,8 @@ Partial Friend Class UCDBLinkForm
         'Make sure the Background process ends when this dialog is closed.
         Try
             If Not BinProcess Is Nothing Then
-                BinProcess.StandardInput.WriteLine("exit")
+                ' A tool that has already exited has no input left to write to.
+                If Not BinProcess.HasExited Then BinProcess.StandardInput.WriteLine("exit")
                 BinProcess.Dispose()
             End If
 
@@ -674,11 +675,18 @@ Partial Friend Class UCDBLinkForm
             Directory.CreateDirectory(BinPath)
 
             ' The UCDB path is passed only when the process starts. Later clicks reuse the running
-            ' process, which keeps the UCDB file it was started with.
+            ' process while the plan's UCDB file stays the same; for another file it is told to
+            ' exit and a new one is started.
+            Dim BinArguments As String = "-bins" + " -output " + """" + BinPath + """" + " " + """" + UCDBLinkData.UCDBFilePath + """"
+            If BinProcess IsNot Nothing AndAlso BinProcess.StartInfo.Arguments <> BinArguments Then
+                If Not BinProcess.HasExited Then BinProcess.StandardInput.WriteLine("exit")
+                BinProcess.Dispose()
+                BinProcess = Nothing
+            End If
             If BinProcess Is Nothing Then
                 BinProcess = New Process
                 BinProcess.StartInfo.FileName = AddInGlobalVariables.ucdbDataPath
-                BinProcess.StartInfo.Arguments = "-bins" + " -output " + """" + BinPath + """" + " " + """" + UCDBLinkData.UCDBFilePath + """"
+                BinProcess.StartInfo.Arguments = BinArguments
                 BinProcess.StartInfo.UseShellExecute = False
                 BinProcess.StartInfo.ErrorDialog = False
                 ' Only standard input is redirected, so there is no output pipe that must be
@@ -718,9 +726,12 @@ Partial Friend Class UCDBLinkForm
             ' for it marks completion.
             BinProcess.StandardInput.WriteLine("report """ + ReportPath + """")
 
-            'potential bug: if the report is not generated due to some error, the addin may running infinitely until the Vcover Process is ended by user
-            While BinProcess.HasExited = False AndAlso Not File.Exists(ReportPath)
+            ' A tool that stays running without writing the report is waited for one minute at
+            ' most, and the bins folder is then looked at as it is.
+            Dim WaitedTenths As Integer = 0
+            While BinProcess.HasExited = False AndAlso Not File.Exists(ReportPath) AndAlso WaitedTenths < 600
                 System.Threading.Thread.Sleep(100) 'Wait for background processes to be complete before searching the bins
+                WaitedTenths += 1
             End While
 
             ' Any file in the bins folder counts as a successful extraction.
@@ -757,13 +768,14 @@ Partial Friend Class UCDBLinkForm
             RuleDialog = New UCDBRuleForm
             ' For DU and Instance, the same value is passed as both name and object path. Test
             ' passes only the name.
-            If SelectedType = "DU" Then
+            ' With no link selected the dialog opens with no preset.
+            If SelectedType = "DU" AndAlso Not LinkValuesListBox.SelectedIndex = -1 Then
                 RuleDialog.SetDUName(LinkValuesListBox.SelectedItem.ToString)
                 RuleDialog.SetObjectPath(LinkValuesListBox.SelectedItem.ToString)
-            ElseIf SelectedType = "Instance" Then
+            ElseIf SelectedType = "Instance" AndAlso Not LinkValuesListBox.SelectedIndex = -1 Then
                 RuleDialog.SetInstanceName(LinkValuesListBox.SelectedItem.ToString)
                 RuleDialog.SetObjectPath(LinkValuesListBox.SelectedItem.ToString)
-            ElseIf SelectedType = "Test" Then
+            ElseIf SelectedType = "Test" AndAlso Not LinkValuesListBox.SelectedIndex = -1 Then
                 RuleDialog.SetTestName(LinkValuesListBox.SelectedItem.ToString)
             ElseIf Not LinkValuesListBox.SelectedIndex = -1 Then
                 RuleDialog.SetObjectPath(LinkValuesListBox.SelectedItem.ToString)

@@ -86,6 +86,7 @@ Friend Class UCDBLinkRecord
     Public Sub AddUCDBLinkRecord(ByVal UntabedSheetName As String)
         Dim Counter As Long
         Dim UntabedSheetValue As String
+        Dim OldLinkDirectory As String = Nothing
         ' With no details sheet the record goes into row 1 of a newly added hidden sheet.
         If UntabedSheetName = Nothing Or Not ExcelObjectsHandlers.SheetExists(LinkDetailsSheetName) = True Then
             Counter = 1
@@ -94,27 +95,27 @@ Friend Class UCDBLinkRecord
             Counter = 0
 
             'Check whether link details entry already exist in _LINK_DETAILS sheet
-            'If an entry with the same UntabedSheetName already exists, remove its link folder and reuse the row
+            'If an entry with the same UntabedSheetName already exists, its link folder is removed once a new file is chosen, and the row is reused
             Do
                 Counter = Counter + 1
                 UntabedSheetValue = ExcelObjectsHandlers.GetCellValue(LinkDetailsSheetName, Counter, UntabedSheetNameColumn)
                 If UntabedSheetValue = UntabedSheetName Then
-                    Dim OldLinkDirectory As String = ExcelObjectsHandlers.GetCellValue(LinkDetailsSheetName, Counter, LinkDirectoryPathColumn)
-                    ' Only a folder under TmpPath is deleted, even if the stored cell was edited
-                    ' by hand.
-                    If IsInsideTmpPath(OldLinkDirectory) Then
-                        MenuSupport.DeleteDirectoryRecursive(OldLinkDirectory)
-                    End If
+                    OldLinkDirectory = ExcelObjectsHandlers.GetCellValue(LinkDetailsSheetName, Counter, LinkDirectoryPathColumn)
                     Exit Do
                 End If
             Loop Until UntabedSheetValue = Nothing
         End If
 
         _UCDBFilePath = GeneralSupportFunctions.OpenFile("UCDB files (*.ucdb)|*.ucdb|All files (*.*)|*.*")
-        ' An empty result means the dialog was cancelled, so no cells are written for this sheet.
+        ' An empty result means the dialog was cancelled, so no cells are written for this sheet
+        ' and an existing link keeps its folder.
         If String.IsNullOrEmpty(_UCDBFilePath) = True Then
             Clear()
             Exit Sub
+        End If
+        ' Only a folder under TmpPath is deleted, even if the stored cell was edited by hand.
+        If IsInsideTmpPath(OldLinkDirectory) Then
+            MenuSupport.DeleteDirectoryRecursive(OldLinkDirectory)
         End If
 
         'Store the UCDB file name and then prepare the link directory

@@ -37,7 +37,7 @@ Partial Class UCDBRuleForm
     ''' <summary>
     ''' Parallel to FillCovTypeComboBox; position n here is the code written for item n there.
     ''' </summary>
-    Private CovType() As String = {"s", "b", "e", "c", "f", "t", "a", "d", "g"}
+    Private CovType() As String = {"s", "b", "c", "e", "f", "t", "a", "d", "g"}
     ''' <summary>
     ''' These three follow the item order of FillCovCalcTypeComboBox, FillDuInstComboBox and
     ''' FillCovSpecialTypeComboBox.
@@ -145,6 +145,7 @@ Partial Class UCDBRuleForm
                     Box.Items.Add(FileLine)
                 End If
             End While
+            File.Close()
             If (Box.Items.Count > 0) Then
                 Box.SelectedIndex = 0
             End If
@@ -172,6 +173,7 @@ Partial Class UCDBRuleForm
                     Box.Items.Add(TestNum)
                 End If
             End While
+            File.Close()
             Box.SelectedIndex = 0
         Else
             Box.Text = Nothing

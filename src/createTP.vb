@@ -42,6 +42,9 @@ Module createTP
     Public Sub CreateNewTestPlan()
         Dim StartNewTP As New CreateTPForm
         StartNewTP.ShowDialog()
+        ' The form keeps the values it returns in its own fields, which stay readable once its
+        ' window is released.
+        StartNewTP.Dispose()
         ' On Cancel the workbook is left untouched.
         If Not StartNewTP.OkPressed Then
             Exit Sub

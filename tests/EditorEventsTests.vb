@@ -32,6 +32,21 @@ Public Class EditorEventsTests
         App.ActiveWorkbook.Sheets.Add()
         PressButton("NewTestplanButton", NameAndOk("Testplan"), Click("Yes"))
         Assert.Equal("Section 1", Cell("Testplan", 4, 3))
+
+        ' Every optional column removed, then Section selected: the dialog says it stays, no error.
+        Said = PressButton("NewTestplanButton", Sub(Shown)
+                                                    Dim Form As CreateTPForm = DirectCast(Shown, CreateTPForm)
+                                                    While Form.TPColumnsListBox.Items.Count > 2
+                                                        Form.TPColumnsListBox.ClearSelected()
+                                                        Form.TPColumnsListBox.SetSelected(2, True)
+                                                        Press(Form, "<---")
+                                                    End While
+                                                    Form.TPColumnsListBox.SetSelected(0, True)
+                                                    Form.TPNameTextBox.Text = "Short"
+                                                    Press(Form, "Ok")
+                                                End Sub)
+        Assert.Single(Said)
+        Assert.Equal("Section|Title|", Cell("Short", 3, 2) & "|" & Cell("Short", 3, 3) & "|" & Cell("Short", 3, 4))
     End Sub
 
     <Fact>
@@ -119,6 +134,28 @@ Public Class EditorEventsTests
         PressButton("DeleteColumnButton")
         Assert.Equal("Title|Link", Cell("Testplan", 3, 3) & "|" & Cell("Testplan", 3, 4))
         Assert.Equal("Title|Link", Cell("More", 3, 3) & "|" & Cell("More", 3, 4))
+    End Sub
+
+    ''' <summary>A plan wider than column Z: a column goes in, a section moves and Format reads two-letter columns.</summary>
+    <Fact>
+    Sub ColumnsBeyondZ()
+        Dim App As Excel.Application = NewPlan()
+        TypeRows("Testplan", 3, 9, String.Join("|", Enumerable.Range(9, 19).Select(Function(C) "C" & C)))
+        App.ActiveSheet.Range("Z5").Select()
+        Assert.Single(PressButton("InsertColumnButton", NameAndOk("Extra")))
+        Assert.Equal("Extra|C27", Cell("Testplan", 3, 27) & "|" & Cell("Testplan", 3, 28))
+        App.ActiveSheet.Range("B6").Select()
+        Assert.Empty(PressButton("SectionUpButton"))
+        Assert.Equal("Section 2|Section 1|SubSection 1.1", Column("Testplan", 3))
+
+        PressButton("FormatTestplanButton")
+        Dim Shown As FormatTPForm = Application.OpenForms.OfType(Of FormatTPForm)().Single()
+        Assert.Equal("AB", Shown.LastColumnTextBox.Text)
+        App.ActiveSheet.Range("AC5").Select()
+        Shown.LastColumnPickUpButton.PerformClick()
+        Assert.Equal("AC", Shown.LastColumnTextBox.Text)
+        Assert.Empty(Answer(Sub() Press(Shown, "Ok")))
+        Assert.Equal("-", Cell("Testplan", 3, 29))
     End Sub
 
     <Fact>

@@ -14,5 +14,11 @@ Public Class ExcelObjectsHandlersTests
         TypeRows("Plan", 3, 2, "Title|Section", "'1|First")
         Assert.False(LocateTestPlan("Plan", False))
         Assert.False(LocateTestPlan("Missing", False))
+        ' From another sheet: no section is found on a sheet without a plan.
+        ExcelApplication.ActiveWorkbook.Sheets.Add()
+        Assert.Null(TestplanSupport.NavigateSection("Plan", "1", 1, 4, 1))
+        ' Deleting a sheet that is not there raises, with Excel's alerts back on.
+        Assert.ThrowsAny(Of Exception)(Sub() DeleteSheetSilently("Missing"))
+        Assert.True(ExcelApplication.DisplayAlerts)
     End Sub
 End Class

@@ -49,6 +49,15 @@ Public Class LinkFormsTests
         Return CStr(Shown.GetType().GetField("SheetName", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Shown))
     End Function
 
+    ''' <summary>The user comes back to a form from another sheet (a window manager does not activate a window that is already active).</summary>
+    Private Shared Sub Activate(Shown As Form)
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Shown, {EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Status(Shown As Form) As String
+        Return Part(Of StatusStrip)(Shown, "UCDBLinkFormStatusStrip").Items(0).Text
+    End Function
+
     ''' <summary>Lets the forms' message loop, threads and timers run until the condition holds.</summary>
     Private Shared Sub WaitFor(Condition As Func(Of Boolean))
         Dim Until As Date = Now.AddSeconds(10)
@@ -81,7 +90,23 @@ Public Class LinkFormsTests
         Part(Of TextBox)(Form, "XMLFileTextBox").Text = "sub.xml"
         Assert.Empty(Answer(Sub() Press(Form, "Add")))
         Assert.Equal("-format " & Part(Of ComboBox)(Form, "FormatComboBox").Text & " ""sub.xml""|XML", Cell("Testplan", 7, 5) & "|" & Cell("Testplan", 7, 6))
+        ' Browse stays beside the XML file box when the form grows.
+        Dim Browse As Button = Part(Of Button)(Form, "BrowseButton")
+        Dim BrowseTop As Integer = Browse.Top
+        Form.Height += 100
+        Assert.Equal(BrowseTop, Browse.Top)
+        ' Testplan has no cache file: that is said once, not over every later message.
+        WaitFor(Function() Status(Form).StartsWith("Couldn't find cache link files"))
+        App.ActiveWorkbook.Sheets.Add()
+        Activate(Form)
+        Assert.StartsWith("UCDB File: ", Status(Form))
+        Dim Until As Date = Now.AddMilliseconds(500)
+        While Now < Until
+            Application.DoEvents()
+        End While
+        Assert.StartsWith("UCDB File: ", Status(Form))
         Form.Close()
+        App.Sheets("Testplan").Activate()
 
         ' The coverage changed after the links were extracted: Yes to the question re-extracts them.
         Dim Record As New UCDBLinkRecord
@@ -157,10 +182,48 @@ Public Class LinkFormsTests
     End Sub
 
     <Fact>
+    Sub ShowBinsReadsTheCoverageOfTheActivePlanAndClosingEndsTheFormsWork()
+        Dim App As Excel.Application = LinkedPlan()
+        PressButton("NewTestplanButton", NameAndOk("Other"))
+        Dim Other As String = TestFile("other.ucdb")
+        File.WriteAllText(Other, "du fpu" & vbLf & "instance /top/fpu0|fpu" & vbLf & "item CoverGroup|/top/fpu0/cg_fp|50|2" & vbLf & "bin bins|mul|1")
+        PressButton("CreateLinkButton", FileName(Other))
+        App.Sheets("Testplan").Activate()
+        App.ActiveSheet.Range("E4").Select()
+        Dim Form As UCDBLinkForm = LinkForm("DU", "alu")
+        Part(Of ListBox)(Form, "LinkValuesListBox").SelectedIndex = 0
+        Press(Form, "Show Bins")
+        Application.OpenForms.OfType(Of UCDBBinLinkForm)().Single().Close()
+
+        ' On the other plan's sheet, Show Bins reads that plan's coverage.
+        App.Sheets("Other").Activate()
+        Activate(Form)
+        WaitFor(Function() Listed(Form, "LinkValuesListBox") = "fpu")
+        Part(Of ListBox)(Form, "LinkValuesListBox").SelectedIndex = 0
+        Assert.Empty(Answer(Sub() Press(Form, "Show Bins")))
+        Dim Bins As UCDBBinLinkForm = Application.OpenForms.OfType(Of UCDBBinLinkForm)().Single()
+        Part(Of ListBox)(Bins, "BinTypeListBox").SelectedItem = "bins"
+        WaitFor(Function() Listed(Bins, "BinLinkValuesListBox") = "/top/fpu0/cg_fp/mul")
+
+        ' The tool has already gone when the form closes: the form's own work still ends.
+        Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim Tool As Diagnostics.Process = DirectCast(GetType(UCDBLinkForm).GetField("_BinProcess", Flags).GetValue(Form), Diagnostics.Process)
+        Tool.Kill()
+        Tool.WaitForExit()
+        Dim Worker As Threading.Thread = DirectCast(GetType(UCDBLinkForm).GetField("AddLinksThread", Flags).GetValue(Form), Threading.Thread)
+        Form.Close()
+        Assert.True(Worker.Join(5000))
+        Assert.True(Bins.IsDisposed)
+    End Sub
+
+    <Fact>
     Sub AddRuleBuildsTheRuleOfTheSelectedDesignUnit()
         Dim App As Excel.Application = LinkedPlan()
         App.ActiveSheet.Range("E4").Select()
         Dim Form As UCDBLinkForm = LinkForm("DU", "alu")
+        ' With no design unit chosen the rule form opens empty.
+        Assert.Empty(Answer(Sub() Press(Form, "Add Rule")))
+        Application.OpenForms.OfType(Of UCDBRuleForm)().Single().Close()
         Part(Of ListBox)(Form, "LinkValuesListBox").SelectedItem = "alu"
         Press(Form, "Add Rule")
         Dim Rule As UCDBRuleForm = Application.OpenForms.OfType(Of UCDBRuleForm)().Single()
@@ -169,6 +232,10 @@ Public Class LinkFormsTests
         Assert.Equal("Coverage", Part(Of ComboBox)(Rule, "TypeComboBox").Text)
         Assert.Empty(Answer(Sub() Press(Rule, "Add")))
         Assert.Equal("COVERAGE:RECURSIVE:DU:TOTAL:s:alu|Rule", Cell("Testplan", 4, 5) & "|" & Cell("Testplan", 4, 6))
+        App.ActiveSheet.Range("E7").Select()
+        Part(Of ComboBox)(Rule, "ComboBox5").SelectedItem = "Condition Coverage"
+        Assert.Empty(Answer(Sub() Press(Rule, "Add")))
+        Assert.Equal("COVERAGE:RECURSIVE:DU:TOTAL:c:alu", Cell("Testplan", 7, 5))
 
         App.ActiveSheet.Range("E5").Select()
         Part(Of ComboBox)(Rule, "TypeComboBox").Text = "Global Attribute"
@@ -185,14 +252,21 @@ Public Class LinkFormsTests
         Rule = Application.OpenForms.OfType(Of UCDBRuleForm)().Single()
         WaitFor(Function() SheetOf(Rule) = "Testplan")
         Assert.Equal("nightly|MODE", Part(Of ComboBox)(Rule, "ComboBox2").Text & "|" & Listed(Rule, "ComboBox3"))
+        ' The lists' files are let go once read, so the tool can write them again.
+        Dim Record As New UCDBLinkRecord
+        Record.GetUCDBLinkRecord("Testplan")
+        Dim Folder As String = Record.LinkDirectory.Replace("\", "/")
+        File.AppendAllText(Path.Combine(Folder, "Test_nightly"), "")
+        ' The link form lets go of its list of tests too.
+        Part(Of ListBox)(Form, "CoverageTypeListBox").SelectedItem = "DU"
+        WaitFor(Function() Listed(Form, "LinkValuesListBox") = "alu")
         ' Object covered keeps its operators after a sheet change of the plan; the test count is refilled.
         Part(Of ComboBox)(Rule, "TypeComboBox").Text = "Object Covered"
         PressButton("AddTabButton", NameAndOk("Second"))
-        ' The user comes back to the rule form from the new sheet (a window manager does not
-        ' activate a window that is already active).
-        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Rule, {EventArgs.Empty})
+        Activate(Rule)
         Assert.Equal("Second", SheetOf(Rule))
         Assert.Equal("Less Than|0|1|2", Part(Of ComboBox)(Rule, "ComboBox2").Text & "|" & Listed(Rule, "ComboBox3"))
+        File.AppendAllText(Path.Combine(Folder, "Test"), "")
         Rule.Close()
         Form.Close()
     End Sub

@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Linq
 Imports System.Xml.Linq
 Imports System.Reflection
+Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
 Imports Microsoft.Win32
 Imports Excel = Microsoft.Office.Interop.Excel
@@ -107,6 +108,11 @@ Public Class MenuEventsTests
         Dim Rows = XDocument.Load(Xml).Descendants("Row").Select(Function(R) String.Join("|", R.Elements("Cell").Select(Function(C) C.Value))).ToList()
         Assert.Equal({"1|Section 1||||x|100", "1.1|A & <b> ""c""||||1|100", "2|Section 2||||1|100", "3|New Section 3||||1|100"}, Rows)
         Assert.Contains("A &amp; &lt;b&gt;", File.ReadAllText(Xml))
+        ' The column names go with the first row written on each tab, also after a commented-out one.
+        TypeRows("Testplan", 4, 2, "!")
+        Xml = TestFile("commented.xml")
+        PressButton("ExportXMLButton", Click("Yes"), FileName(Xml))
+        Assert.Equal(2, Regex.Matches(File.ReadAllText(Xml), "<!-- Title -->").Count)
     End Sub
 
     <Fact>

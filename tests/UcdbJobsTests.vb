@@ -43,6 +43,32 @@ Public Class UcdbJobsTests
             Assert.Equal(Column("Testplan", Col), Column("Imported", Col))
         Next
         Assert.Equal(Excel.XlLineStyle.xlContinuous, App.Sheets("Imported").Range("C5").Borders(Excel.XlBordersIndex.xlEdgeBottom).LineStyle)
+
+        ' A plan wider than column Z: each cell over Excel's limit is named.
+        Dim Wide As String = TestFile("wide.ucdb")
+        Dim Over As New String("x"c, 33000)
+        File.WriteAllText(Wide, "testplan Wide|" & String.Join("|", Enumerable.Range(1, 26).Select(Function(F) "F" & F)) & vbLf &
+                          "section 1|First" & vbLf & "field F1|" & Over & vbLf & "field F26|" & Over & vbLf)
+        Dim Said = PressButton("ImportTestplanButton", Sub(Shown)
+                                                           DirectCast(Shown, ImportTPForm).TPNameTextBox.Text = "Wide"
+                                                           DirectCast(Shown, ImportTPForm).UCDBFilePathTextBox.Text = Wide
+                                                           Press(Shown, "Ok")
+                                                       End Sub)
+        Assert.Equal(2, Said.Count)
+        Assert.Contains("D4 AC4", Said(1))
+
+        ' Another version picked in the save dialog is the default when the add-in starts again.
+        ExcelApplication.Sheets("Testplan").Activate()
+        xml2ucdbVersions = {xml2ucdbVersions(0), "other"}
+        xml2ucdbPaths = {xml2ucdbPaths(0), xml2ucdbPaths(0)}
+        Dim Again As String = TestFile("again.ucdb")
+        PressButton("ExportUCDBButton", Sub(Shown)
+                                            Shown.Controls.Cast(Of Control)().SelectMany(Function(C) C.Controls.Cast(Of Control)().Concat({C})).OfType(Of ComboBox)().First(Function(C) C.DropDownStyle = ComboBoxStyle.DropDownList).SelectedIndex = 1
+                                            FileName(Again)(Shown)
+                                        End Sub)
+        Assert.True(File.Exists(Again))
+        AddInManagment.GetRegistryDataToVar()
+        Assert.Equal(2, DefaultUCDBVer)
     End Sub
 
     <Fact>
@@ -60,6 +86,9 @@ Public Class UcdbJobsTests
         ExcelApplication.Sheets("Testplan").Activate()
         Said = PressButton("AnnotateButton", FileName(Plain))
         Assert.Contains("No Coverage Information", Said(1))
+        ucdbDataPath = TestFile("gone.exe")
+        Said = PressButton("AnnotateButton", FileName(Plain))
+        Assert.Contains("Failed to run gone.exe", Said(1))
         xml2ucdbPaths = {TestFile("no-such-version")}
         Dim Never As String = TestFile("never.ucdb")
         Said = PressButton("ExportUCDBButton", FileName(Never))
@@ -108,6 +137,9 @@ Public Class UcdbJobsTests
 
         Said = PressButton("CreateLinkButton", Click("No"))
         Assert.Contains("already linked to: " & vbCrLf & Ucdb, Said.Single().Replace(vbLf, vbCrLf).Replace(vbCr & vbCrLf, vbCrLf))
+        Assert.True(Directory.Exists(Folder))
+        ' Yes, then no new file chosen: the link keeps its folder.
+        PressButton("CreateLinkButton", Click("Yes"), Click("Cancel"))
         Assert.True(Directory.Exists(Folder))
 
         Said = PressButton("RemoveLinkButton")
