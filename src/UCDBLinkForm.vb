@@ -768,16 +768,17 @@ Partial Friend Class UCDBLinkForm
             RuleDialog = New UCDBRuleForm
             ' For DU and Instance, the same value is passed as both name and object path. Test
             ' passes only the name.
-            ' With no link selected the dialog opens with no preset.
-            If SelectedType = "DU" AndAlso Not LinkValuesListBox.SelectedIndex = -1 Then
+            If LinkValuesListBox.SelectedIndex = -1 Then
+                ' With no link selected the dialog opens with no preset.
+            ElseIf SelectedType = "DU" Then
                 RuleDialog.SetDUName(LinkValuesListBox.SelectedItem.ToString)
                 RuleDialog.SetObjectPath(LinkValuesListBox.SelectedItem.ToString)
-            ElseIf SelectedType = "Instance" AndAlso Not LinkValuesListBox.SelectedIndex = -1 Then
+            ElseIf SelectedType = "Instance" Then
                 RuleDialog.SetInstanceName(LinkValuesListBox.SelectedItem.ToString)
                 RuleDialog.SetObjectPath(LinkValuesListBox.SelectedItem.ToString)
-            ElseIf SelectedType = "Test" AndAlso Not LinkValuesListBox.SelectedIndex = -1 Then
+            ElseIf SelectedType = "Test" Then
                 RuleDialog.SetTestName(LinkValuesListBox.SelectedItem.ToString)
-            ElseIf Not LinkValuesListBox.SelectedIndex = -1 Then
+            Else
                 RuleDialog.SetObjectPath(LinkValuesListBox.SelectedItem.ToString)
             End If
             RuleDialog.Show()

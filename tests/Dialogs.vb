@@ -39,9 +39,14 @@ Module Dialogs
     ''' <summary>Answers a file dialog: types the file name, then presses Save or Open.</summary>
     Function FileName(Path As String) As Action(Of Form)
         Return Sub(Shown)
-                   Shown.Controls.Cast(Of Control)().SelectMany(Function(C) C.Controls.Cast(Of Control)().Concat({C})).OfType(Of ComboBox)().First(Function(C) C.DropDownStyle = ComboBoxStyle.DropDown).Text = Path
+                   ComboBoxes(Shown).First(Function(C) C.DropDownStyle = ComboBoxStyle.DropDown).Text = Path
                    Press(Shown, If(Buttons(Shown).Any(Function(B) B.Text.Replace("&", "") = "Save"), "Save", "Open"))
                End Sub
+    End Function
+
+    ''' <summary>The combo boxes of a file dialog: the file name, and the file type.</summary>
+    Function ComboBoxes(Shown As Form) As IEnumerable(Of ComboBox)
+        Return Shown.Controls.Cast(Of Control)().SelectMany(Function(C) C.Controls.Cast(Of Control)().Concat({C})).OfType(Of ComboBox)()
     End Function
 
     ''' <summary>Presses the form's button that shows this text.</summary>

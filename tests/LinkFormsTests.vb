@@ -44,9 +44,14 @@ Public Class LinkFormsTests
         Return String.Join("|", CType(Box.Items, Collections.IEnumerable).Cast(Of Object)())
     End Function
 
+    ''' <summary>A private field of a form.</summary>
+    Private Shared Function Field(Shown As Form, Name As String) As Object
+        Return Shown.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Shown)
+    End Function
+
     ''' <summary>The sheet that a link or rule form read when it was last activated.</summary>
     Private Shared Function SheetOf(Shown As Form) As String
-        Return CStr(Shown.GetType().GetField("SheetName", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Shown))
+        Return CStr(Field(Shown, "SheetName"))
     End Function
 
     ''' <summary>The user comes back to a form from another sheet (a window manager does not activate a window that is already active).</summary>
@@ -206,11 +211,10 @@ Public Class LinkFormsTests
         WaitFor(Function() Listed(Bins, "BinLinkValuesListBox") = "/top/fpu0/cg_fp/mul")
 
         ' The tool has already gone when the form closes: the form's own work still ends.
-        Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-        Dim Tool As Diagnostics.Process = DirectCast(GetType(UCDBLinkForm).GetField("_BinProcess", Flags).GetValue(Form), Diagnostics.Process)
+        Dim Tool As Diagnostics.Process = DirectCast(Field(Form, "_BinProcess"), Diagnostics.Process)
         Tool.Kill()
         Tool.WaitForExit()
-        Dim Worker As Threading.Thread = DirectCast(GetType(UCDBLinkForm).GetField("AddLinksThread", Flags).GetValue(Form), Threading.Thread)
+        Dim Worker As Threading.Thread = DirectCast(Field(Form, "AddLinksThread"), Threading.Thread)
         Form.Close()
         Assert.True(Worker.Join(5000))
         Assert.True(Bins.IsDisposed)

@@ -63,7 +63,7 @@ Public Class UcdbJobsTests
         xml2ucdbPaths = {xml2ucdbPaths(0), xml2ucdbPaths(0)}
         Dim Again As String = TestFile("again.ucdb")
         PressButton("ExportUCDBButton", Sub(Shown)
-                                            Shown.Controls.Cast(Of Control)().SelectMany(Function(C) C.Controls.Cast(Of Control)().Concat({C})).OfType(Of ComboBox)().First(Function(C) C.DropDownStyle = ComboBoxStyle.DropDownList).SelectedIndex = 1
+                                            ComboBoxes(Shown).First(Function(C) C.DropDownStyle = ComboBoxStyle.DropDownList).SelectedIndex = 1
                                             FileName(Again)(Shown)
                                         End Sub)
         Assert.True(File.Exists(Again))
