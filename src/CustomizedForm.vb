@@ -5,7 +5,7 @@ Public Class CustomizedForm
     ''' <summary>
     ''' True while at least one form is open; IsThereShownForms returns it.
     ''' </summary>
-    Private Shared NoFormShown As Boolean = False
+    Private Shared AnyFormShown As Boolean = False
     Private Shared ShownFormsCount As Integer = 0
     Public Delegate Sub OnCloseFuncDelegate()
     Private Shared CallOnCloseFunc As OnCloseFuncDelegate = Nothing
@@ -15,15 +15,15 @@ Public Class CustomizedForm
     ''' <summary>
     ''' Runs on Load, once per form instance.
     ''' </summary>
-    Private Sub CustomizedForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub CustomizedForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ShownFormsCount += 1
-        NoFormShown = True
+        AnyFormShown = True
     End Sub
     Private Sub CustomizedForm_FormClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.FormClosed
         ShownFormsCount -= 1
         ' Closing the last open form runs the callback.
         If ShownFormsCount = 0 Then
-            NoFormShown = False : If Not CallOnCloseFunc Is Nothing Then CallOnCloseFunc()
+            AnyFormShown = False : If Not CallOnCloseFunc Is Nothing Then CallOnCloseFunc()
         End If
     End Sub
     ''' <summary>
@@ -37,6 +37,6 @@ Public Class CustomizedForm
         End Try
     End Sub
     Public Shared Function IsThereShownForms() As Boolean
-        Return NoFormShown
+        Return AnyFormShown
     End Function
 End Class

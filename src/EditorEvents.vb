@@ -37,7 +37,7 @@ Module EditorEvents
         End Try
     End Sub
     Public Sub AddNewTabEvent() 'add a new tab that has the same entries as the original one but empty
-        Dim TabCount As Integer
+        Dim ColumnNum As Integer
         Dim ThisSheetName, NewTabName, NewRowValue As String
         Dim ThisTabDetails As TestplanSupport.TabDataT
         Try
@@ -64,12 +64,12 @@ Module EditorEvents
                 NewRowValue = CStr(CDbl(TestplanSupport.GetLastSectioninSheet(TestplanSupport.GetTabName(ThisTabDetails))) + 1)
             End With
             'get and populate the heading values and format of the active sheet in the new sheet.
-            For TabCount = AddInGlobalVariables.TPStartColumn To AddInGlobalVariables.TPLastColumn
+            For ColumnNum = AddInGlobalVariables.TPStartColumn To AddInGlobalVariables.TPLastColumn
                 ' Only the heading row is copied: its value and bold state for each column from
                 ' TPStartColumn to TPLastColumn.
-                ExcelObjectsHandlers.SetCellValue(NewTabName, AddInGlobalVariables.TPStartRow, TabCount, ExcelObjectsHandlers.GetCellValue(ThisSheetName, AddInGlobalVariables.TPStartRow, TabCount))
-                ExcelObjectsHandlers.SetCellFontBold(NewTabName, AddInGlobalVariables.TPStartRow, TabCount, ExcelObjectsHandlers.IsCellFontBold(ThisSheetName, AddInGlobalVariables.TPStartRow, TabCount))
-            Next TabCount
+                ExcelObjectsHandlers.SetCellValue(NewTabName, AddInGlobalVariables.TPStartRow, ColumnNum, ExcelObjectsHandlers.GetCellValue(ThisSheetName, AddInGlobalVariables.TPStartRow, ColumnNum))
+                ExcelObjectsHandlers.SetCellFontBold(NewTabName, AddInGlobalVariables.TPStartRow, ColumnNum, ExcelObjectsHandlers.IsCellFontBold(ThisSheetName, AddInGlobalVariables.TPStartRow, ColumnNum))
+            Next ColumnNum
             ' The shared TPLastRow now describes the new sheet, which holds only its heading row,
             ' before the first entry row is inserted below it.
             AddInGlobalVariables.TPLastRow = AddInGlobalVariables.TPStartRow
@@ -180,7 +180,7 @@ Module EditorEvents
         End Try
     End Sub
     Public Sub MoveSectionDownEvent() 'Moves the entire selected section one entry down
-        Dim RownumberAfterMove, ThisSectionTestName, ThisSheetName As String
+        Dim NextSectionNum, ThisSectionNum, ThisSheetName As String
         Dim Rownumber As Long
         Try
             ExcelObjectsHandlers.SetExcelScreenUpdating(False)
@@ -194,11 +194,11 @@ Module EditorEvents
                        MsgErrorHandler.GetErrorTitle(MsgErrorHandler.ErrorMsgTitleEnum.Invalid_Selection))
                 Exit Sub
             End If
-            ThisSectionTestName = ExcelObjectsHandlers.GetCellValue(ThisSheetName, Rownumber, AddInGlobalVariables.TPStartColumn)
+            ThisSectionNum = ExcelObjectsHandlers.GetCellValue(ThisSheetName, Rownumber, AddInGlobalVariables.TPStartColumn)
             ' Searches forward (last argument 1) at the level GetNumberLevels gives for this
             ' value; an empty result means there is no following section to swap with.
-            RownumberAfterMove = TestplanSupport.NavigateSection(ThisSheetName, ThisSectionTestName, TestplanSupport.GetNumberLevels(ThisSectionTestName), Rownumber, 1)
-            If RownumberAfterMove = vbNullString Then
+            NextSectionNum = TestplanSupport.NavigateSection(ThisSheetName, ThisSectionNum, TestplanSupport.GetNumberLevels(ThisSectionNum), Rownumber, 1)
+            If NextSectionNum = vbNullString Then
                 MsgBox(MsgErrorHandler.GetErrorMsg(MsgErrorHandler.ErrorMsgEnum.can_not_move_last_section_down), _
                        MsgBoxStyle.Information, MsgErrorHandler.GetErrorTitle(MsgErrorHandler.ErrorMsgTitleEnum.Section_movement_Error))
                 Exit Sub
@@ -206,7 +206,7 @@ Module EditorEvents
             ' A downward move is done as an upward move: the value found is passed where
             ' MoveSectionUpEvent passes the selected section's value, with False and this
             ' section's value added.
-            EditorSupport.MoveSectionOneStepUpward(ExcelObjectsHandlers.GetActiveSheetName(), RownumberAfterMove, False, ThisSectionTestName)
+            EditorSupport.MoveSectionOneStepUpward(ExcelObjectsHandlers.GetActiveSheetName(), NextSectionNum, False, ThisSectionNum)
         Catch ex As Exception
             ExceptionHandler.HandleException(ex, MsgErrorHandler.GetErrorMsg(MsgErrorHandler.ErrorMsgEnum.fatal_error, "moving section down"))
         Finally
@@ -239,12 +239,12 @@ Module EditorEvents
         End Try
     End Sub
     Public Sub FormatTPEvent() 'adjust RVE testplan format
-        Dim FormForm As FormatTPForm
+        Dim FormatForm As FormatTPForm
         ' The form is created before the workbook check but only shown when a workbook is open.
-        FormForm = New FormatTPForm
+        FormatForm = New FormatTPForm
         Try
             If ExcelObjectsHandlers.IsThereAWorkBook() = True Then
-                FormForm.Show()
+                FormatForm.Show()
             Else
                 MsgBox(MsgErrorHandler.GetErrorMsg(MsgErrorHandler.ErrorMsgEnum.no_workbook_opened), MsgBoxStyle.Information, MsgErrorHandler.GetErrorTitle(MsgErrorHandler.ErrorMsgTitleEnum.Operation_Failed))
             End If

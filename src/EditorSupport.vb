@@ -69,12 +69,12 @@ Module EditorSupport
 
             RowFound = False
             'check if we marked the section for deletion
-            For runningVarviarly As Integer = 0 To UBound(SelectedRows)
-                If (SelectedRows(runningVarviarly) = runningVar) Then
+            For SelectedIndex As Integer = 0 To UBound(SelectedRows)
+                If (SelectedRows(SelectedIndex) = runningVar) Then
                     RowFound = True
                     Exit For
                 End If
-            Next runningVarviarly
+            Next SelectedIndex
             'if not found, then not all subsesctions are selected
             If (Not RowFound) Then IsAllSubSectionSelected = False
         Next runningVar

@@ -352,18 +352,18 @@ Friend Module ExcelObjectsHandlers
     End Function
 
     'Inserts a column (returns true for success)
-    Public Function InsertColumn( SheetName As String, newRowLoc As Long) As Boolean
+    Public Function InsertColumn( SheetName As String, newColumnLoc As Long) As Boolean
         ' Maps a column number to its letters, so 3 gives "C:C" below and 28 gives "AB:AB". A
         ' number below 1 gives "--", which the location check below refuses.
-        Dim newColumnLoc As String = TestplanSupport.GetColumnString(CInt(newRowLoc))
+        Dim newColumnLetters As String = TestplanSupport.GetColumnString(CInt(newColumnLoc))
 
         Try
             SetUSCultureInfo()
 
-            If Not ValidRowOrColumnLoc(newRowLoc) Then Return False
+            If Not ValidRowOrColumnLoc(newColumnLoc) Then Return False
 
             If SheetName <> Nothing Then
-                ExcelApplication.Sheets(SheetName).Columns(CStr(newColumnLoc) & ":" & CStr(newColumnLoc)).EntireColumn.Insert()
+                ExcelApplication.Sheets(SheetName).Columns(CStr(newColumnLetters) & ":" & CStr(newColumnLetters)).EntireColumn.Insert()
             Else
                 Return False
             End If

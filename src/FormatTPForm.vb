@@ -13,96 +13,96 @@ Friend Class FormatTPForm
     ''' </summary>
     Private Sub AutoTPDetection()
         'Try to detect the testplan layout
-        Dim StartColumn As Long
-        Dim StartRow As Integer
+        Dim StartRow As Long
+        Dim StartColumn As Integer
         Dim LastColumn As Integer
         Dim LastRow As Long
-        Dim ColumnCounter, RowCounter, CellRow As Integer
-        Dim CellColumn As Long
-        Dim ColumnFound, RowFound As Boolean
+        Dim RowCounter, ColumnCounter, CellColumn As Integer
+        Dim CellRow As Long
+        Dim StartFound, LastFound As Boolean
         Dim ColorOne, ColorTwo As Color
 
-        ColumnFound = False
+        StartFound = False
 
-        Dim eachColumn As Long = 1
-        ' The lowest eachColumn with any match wins, then the lowest eachRow within it; both loops
+        Dim eachRow As Long = 1
+        ' The lowest eachRow with any match wins, then the lowest eachColumn within it; both loops
         ' stop at the first hit.
-        While (eachColumn <= 25 AndAlso Not ColumnFound)
+        While (eachRow <= 25 AndAlso Not StartFound)
 
-            Dim eachRow As Integer = 1
-            While (eachRow <= 25 AndAlso Not ColumnFound)
-                If (TestplanSupport.IsValidTPStart(eachColumn, eachRow, ExcelObjectsHandlers.GetActiveSheetName())) Then
-                    StartColumn = eachColumn
+            Dim eachColumn As Integer = 1
+            While (eachColumn <= 25 AndAlso Not StartFound)
+                If (TestplanSupport.IsValidTPStart(eachRow, eachColumn, ExcelObjectsHandlers.GetActiveSheetName())) Then
                     StartRow = eachRow
-                    ColumnFound = True
+                    StartColumn = eachColumn
+                    StartFound = True
                     Exit While
                 End If
-                eachRow = eachRow + 1
+                eachColumn = eachColumn + 1
             End While
 
-            If (ColumnFound) Then
+            If (StartFound) Then
                 Exit While
             End If
 
-            eachColumn = eachColumn + 1
+            eachRow = eachRow + 1
         End While
 
-        If (ColumnFound) Then 'Get color info
-            ColorOne = ExcelObjectsHandlers.GetCellColor(ExcelObjectsHandlers.GetActiveSheetName(), StartColumn, StartRow)
+        If (StartFound) Then 'Get color info
+            ColorOne = ExcelObjectsHandlers.GetCellColor(ExcelObjectsHandlers.GetActiveSheetName(), StartRow, StartColumn)
             ' The second colour comes from the cell just after the start, the other half of the
             ' alternating pair.
-            ColorTwo = ExcelObjectsHandlers.GetCellColor(ExcelObjectsHandlers.GetActiveSheetName(), StartColumn, StartRow + 1)
+            ColorTwo = ExcelObjectsHandlers.GetCellColor(ExcelObjectsHandlers.GetActiveSheetName(), StartRow, StartColumn + 1)
 
-            RowFound = False
-            CellColumn = StartColumn + 1
+            LastFound = False
+            CellRow = StartRow + 1
 
             ' If no non-empty cell follows the start, LastRow keeps the start index.
-            LastRow = StartColumn
-            ColumnCounter = 0
+            LastRow = StartRow
+            RowCounter = 0
 
             ' Stops after 11 consecutive empty cells and keeps the last non-empty index. E.g.
             ' start 2, values at 3 to 5, empty 6 to 16: the scan ends with LastRow = 5.
-            While (Not RowFound)
+            While (Not LastFound)
 
-                If (String.IsNullOrEmpty(ExcelObjectsHandlers.GetCellValue(ExcelObjectsHandlers.GetActiveSheetName(), CellColumn, StartRow))) Then
-                    ColumnCounter = ColumnCounter + 1
-
-                    If (ColumnCounter > 10) Then
-                        RowFound = True
-                    End If
-                Else
-                    ColumnCounter = 0
-                    LastRow = CellColumn
-                End If
-
-                CellColumn = CellColumn + 1
-            End While
-
-            RowFound = False
-            CellRow = StartRow
-
-            ' Same 11-empty rule along the other index; RowCounter starts at 0 as an uninitialised
-            ' Integer.
-            While (Not RowFound)
-
-                If (String.IsNullOrEmpty(ExcelObjectsHandlers.GetCellValue(ExcelObjectsHandlers.GetActiveSheetName(), StartColumn, CellRow))) Then
+                If (String.IsNullOrEmpty(ExcelObjectsHandlers.GetCellValue(ExcelObjectsHandlers.GetActiveSheetName(), CellRow, StartColumn))) Then
                     RowCounter = RowCounter + 1
 
                     If (RowCounter > 10) Then
-                        RowFound = True
+                        LastFound = True
                     End If
                 Else
                     RowCounter = 0
-                    LastColumn = CellRow
+                    LastRow = CellRow
                 End If
 
                 CellRow = CellRow + 1
             End While
 
+            LastFound = False
+            CellColumn = StartColumn
+
+            ' Same 11-empty rule along the header row; ColumnCounter starts at 0 as an
+            ' uninitialised Integer.
+            While (Not LastFound)
+
+                If (String.IsNullOrEmpty(ExcelObjectsHandlers.GetCellValue(ExcelObjectsHandlers.GetActiveSheetName(), StartRow, CellColumn))) Then
+                    ColumnCounter = ColumnCounter + 1
+
+                    If (ColumnCounter > 10) Then
+                        LastFound = True
+                    End If
+                Else
+                    ColumnCounter = 0
+                    LastColumn = CellColumn
+                End If
+
+                CellColumn = CellColumn + 1
+            End While
+
             ' Column numbers are shown as letters: 1 gives "A", 3 gives "C" and 27 gives "AA".
-            StartColumnTextBox.Text = TestplanSupport.GetColumnString(StartRow)
+            StartColumnTextBox.Text = TestplanSupport.GetColumnString(StartColumn)
             LastColumnTextBox.Text = TestplanSupport.GetColumnString(LastColumn)
-            StartRowTextBox.Text = StartColumn
+            StartRowTextBox.Text = StartRow
             LastRowTextBox.Text = LastRow
 
             ' Equal colours mean no alternation was detected, so the defaults set in Load stay.

@@ -117,7 +117,7 @@ Partial Module MenuEvents
             Dim TP As String
             Dim TPName As String
             Dim SelectedUCDBFile As String
-            Dim CoverageAnnotateFilePath As String
+            Dim CoverageAnnotateOutput As String
 
             ' Screen updating is switched back on in the Finally block, which also runs after each
             ' Exit Sub.
@@ -140,13 +140,13 @@ Partial Module MenuEvents
             CoverageDataFilePath = TmpPath & "\CoverageAnnotate.txt"
             ' The return value is the tool's console text, not the data. The data itself is
             ' written to CoverageDataFilePath.
-            CoverageAnnotateFilePath = CallUCDBData(ucdbDataPath, SelectedUCDBFile, CoverageDataFilePath, "-coverage")
+            CoverageAnnotateOutput = CallUCDBData(ucdbDataPath, SelectedUCDBFile, CoverageDataFilePath, "-coverage")
 
             ' Nothing here tells BackAnnCBFunc that the first parsed line holds the totals.
             BackAnnData.TotalCoverage = Nothing
             BackAnnData.TotalObjects = Nothing
             ' Success is recognised only by this exact phrase in the tool's output.
-            If (CoverageAnnotateFilePath.Contains("Coverage extraction completed successfully.")) Then
+            If (CoverageAnnotateOutput.Contains("Coverage extraction completed successfully.")) Then
                 'Found coverage.
                 'Locate coverage and objects columns or add 2 empty columns to the test plan
                 BackAnnData.CoverageColumnPos = FindColumnNumber(TP, "Coverage", TPStartRow)
@@ -170,7 +170,7 @@ Partial Module MenuEvents
                 'Parse ucdbdata file and annotate coverage and objects data in the test plan
                 ParseDataFile(CoverageDataFilePath, AddressOf BackAnnCBFunc, BackAnnData)
             Else
-                MsgBox(GetErrorMsg(ErrorMsgEnum.failed_to_extract_coverage_info_from_ucdbfile, SelectedUCDBFile, CoverageAnnotateFilePath, Nothing), _
+                MsgBox(GetErrorMsg(ErrorMsgEnum.failed_to_extract_coverage_info_from_ucdbfile, SelectedUCDBFile, CoverageAnnotateOutput, Nothing), _
                        MsgBoxStyle.Information + MsgBoxStyle.OkOnly, GetErrorTitle(ErrorMsgTitleEnum.Coverage_Annotation_Error))
             End If
 

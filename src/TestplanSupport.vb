@@ -133,18 +133,18 @@ FTP_Found:
     Function GetLevelPostFix(ByVal Section As String, ByVal Level As Integer) As String
         Dim LenSection As Integer
         Dim Idx As Integer
-        Dim Idx2 As Integer
+        Dim LevelsFound As Integer
         Dim CharLoc As Integer
 
         CharLoc = 0
-        Idx2 = 0
+        LevelsFound = 0
         LenSection = Len(Section)
         For Idx = 1 To LenSection
 
             If Mid(Section, Idx, 1) = "." Then
-                Idx2 = Idx2 + 1
+                LevelsFound = LevelsFound + 1
 
-                If Level = Idx2 Then
+                If Level = LevelsFound Then
                     CharLoc = Idx
                     Exit For
 
@@ -205,8 +205,8 @@ FTP_Found:
 
     Sub AdjustTPFormat(ByVal SheetName As String, ByVal ColorOne As System.Drawing.Color, ByVal ColorTwo As System.Drawing.Color, Optional ByVal CheckAutoColorSettings As Boolean = True, Optional ByVal SetPaneFreeze As Boolean = False)
 
-        Dim ClaimsColorToggle As Boolean
-        Dim PredicateColorToggle As Boolean
+        Dim AutoSizeColumn As Boolean
+        Dim AutoColorTP As Boolean
         Dim StartColLetter As String
         Dim EndColLetter As String
         Dim ColLetter As String
@@ -216,8 +216,8 @@ FTP_Found:
 
         ' Bit 16 of Settings enables autofit and the width of 50 for Description and Link columns.
         ' Bit 128 enables the alternating column fill.
-        ClaimsColorToggle = ((Settings And 16) <> 0)
-        PredicateColorToggle = ((Settings And 128) <> 0)
+        AutoSizeColumn = ((Settings And 16) <> 0)
+        AutoColorTP = ((Settings And 128) <> 0)
 
         StartColLetter = GetColumnString(TPStartColumn)
         EndColLetter = GetColumnString(TPLastColumn)
@@ -237,7 +237,7 @@ FTP_Found:
 
         End If
         SelectSheet(ActiveSheetName)
-        If ClaimsColorToggle Then
+        If AutoSizeColumn Then
             CurrentXlRange = GetColumnsRange(SheetName, StartColLetter & ":" & EndColLetter)
             ' Autofit runs before the loop so that it does not undo the fixed width set later for
             ' Description and Link.
@@ -250,7 +250,7 @@ FTP_Found:
             ' PrevColor advances only when a column is filled, so filled columns go ColorOne,
             ' ColorTwo, ColorOne and so on. CheckAutoColorSettings = False forces the fill
             ' regardless of bit 128.
-            If PredicateColorToggle Or (Not CheckAutoColorSettings) Then
+            If AutoColorTP Or (Not CheckAutoColorSettings) Then
                 CurrentXlRange = GetRange(SheetName, ColLetter & TPStartRow & ":" & ColLetter & TPLastRow)
 
                 SetRangeInteriorColor(CurrentXlRange, PrevColor)
@@ -260,7 +260,7 @@ FTP_Found:
 
             SetRangeVerticalAlignment(CurrentXlRange, Microsoft.Office.Interop.Excel.Constants.xlTop)
             If ((GetCellValue(SheetName, TPStartRow, idx) = "Description") Or (GetCellValue(SheetName, TPStartRow, idx) = "Link")) Then
-                If ClaimsColorToggle Then
+                If AutoSizeColumn Then
                     SetColumnWidth(SheetName, idx, 50, True)
                 End If
                 CurrentXlRange = GetColumnsRange(SheetName, ColLetter & ":" & ColLetter)
@@ -354,10 +354,10 @@ FTP_Found:
     Function GetChildSection(ByVal SectionNum As String) As String
 
         Dim idx As Integer
-        Dim Len_Renamed As Integer       'Len is a function
+        Dim LenSection As Integer
 
-        Len_Renamed = Len(SectionNum)
-        For idx = Len_Renamed - 1 To 0 Step -1
+        LenSection = Len(SectionNum)
+        For idx = LenSection - 1 To 0 Step -1
 
             If SectionNum(idx) = "." Then
                 Exit For
@@ -368,7 +368,7 @@ FTP_Found:
             GetChildSection = SectionNum
 
         Else
-            GetChildSection = Mid(SectionNum, idx + 2, Len_Renamed - idx - 1)
+            GetChildSection = Mid(SectionNum, idx + 2, LenSection - idx - 1)
 
         End If
 
@@ -479,7 +479,7 @@ FTP_Found:
     ' </summary>
     ' <remarks></remarks>
     Sub FixDetailsSheet()
-        Dim PreUpgradeVersions As Integer
+        Dim FirstTabNum As Integer
         Dim idx As Integer
         Dim tmp As String
 
@@ -489,7 +489,7 @@ FTP_Found:
         tmp = GetCellValue(LinkDetailsSheetName, 1, TabNumColumn)
         If tmp <> Nothing Then
 
-            If Integer.TryParse(tmp, PreUpgradeVersions) Then
+            If Integer.TryParse(tmp, FirstTabNum) Then
                 Exit Sub        'we cleary have been here beofre
             End If
 
@@ -587,7 +587,7 @@ FTP_Found:
     ''' No check for an existing entry is made, so duplicates are appended and lookups return the
     ''' first one.
     ''' </summary>
-    Sub AddTabEntry(ByVal NewTabpName As String, ByVal TabNum As Integer, ByVal TPName As String)
+    Sub AddTabEntry(ByVal NewTabName As String, ByVal TabNum As Integer, ByVal TPName As String)
         Dim NextRow As Long
 
         NextRow = 1
@@ -600,7 +600,7 @@ FTP_Found:
             AddSheet(LinkDetailsSheetName, True)
 
         End If
-        SetCellValue(LinkDetailsSheetName, NextRow, SheetNameColumn, NewTabpName)
+        SetCellValue(LinkDetailsSheetName, NextRow, SheetNameColumn, NewTabName)
         SetCellValue(LinkDetailsSheetName, NextRow, TabNumColumn, TabNum.ToString())
         SetCellValue(LinkDetailsSheetName, NextRow, FirstTabColumn, TPName)
 
@@ -613,8 +613,8 @@ FTP_Found:
     ''' </summary>
     Function NavigateSection(ByVal SheetName As String, ByVal SectionNum As String, ByVal SectionLevel As Integer, ByVal RowNum As Long, ByVal Increment As Integer) As String
         Dim CurrentSectionNum As String
-        Dim Start As Long
-        Dim Endd As Long
+        Dim LastRow As Long
+        Dim FirstRow As Long
         Dim Inc As Long
         Dim Level As Integer
         Dim Idx As Long
@@ -635,13 +635,13 @@ FTP_Found:
         ' A negative Increment walks up to the first row below the header. A positive one walks
         ' down to TPLastRow, and zero returns Nothing.
         If Increment < 0 Then
-            Start = TPStartRow + 1
-            Endd = RowNum - 1
+            LastRow = TPStartRow + 1
+            FirstRow = RowNum - 1
             Inc = -1
 
         ElseIf Increment > 0 Then
-            Start = TPLastRow
-            Endd = RowNum + 1
+            LastRow = TPLastRow
+            FirstRow = RowNum + 1
             Inc = 1
 
         Else
@@ -649,7 +649,7 @@ FTP_Found:
 
         End If
         SectionCount = 0
-        For Idx = Endd To Start Step Inc
+        For Idx = FirstRow To LastRow Step Inc
             CurrentSectionNum = GetCellValue(SheetName, Idx, TPStartColumn)
             Level = GetNumberLevels(CurrentSectionNum)
             If Level = SectionLevel Then
@@ -674,18 +674,18 @@ FTP_Found:
     ''' "2.3.4" gives "2" for Level 1 and "2.3" for Level 2.
     ''' </summary>
     Function GetLevelPreFix(ByVal Section As String, ByVal Level As Integer) As String
-        Dim ModVal As Integer
+        Dim LevelsFound As Integer
         Dim CharCount As Integer
         Dim idx As Integer
         Dim LocFound As Boolean
 
-        ModVal = 0
+        LevelsFound = 0
         CharCount = 0
         For idx = 1 To Len(Section)
 
             If Mid(Section, idx, 1) = "." Then
-                ModVal = ModVal + 1
-                If Level = ModVal Then
+                LevelsFound = LevelsFound + 1
+                If Level = LevelsFound Then
                     LocFound = True
                     Exit For
 

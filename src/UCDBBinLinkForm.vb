@@ -106,7 +106,7 @@ Partial Public Class UCDBBinLinkForm
     Private Sub RefreshBinLinksThread()
         Dim LastSearchString As String = Nothing
         Dim LinkFilePath As String = Nothing
-        Dim AllLinks As String = Nothing
+        Dim LinkLine As String = Nothing
         Dim LinkIndex As Integer = 0
         Dim LinkFileReader As StreamReader = Nothing
         Dim UpdateExistingLinks As Boolean = False
@@ -199,15 +199,15 @@ Partial Public Class UCDBBinLinkForm
                                 UpdateNewLinks = False
                             End If
                         Else
-                            AllLinks = LinkFileReader.ReadLine()
+                            LinkLine = LinkFileReader.ReadLine()
                             ' Empty lines are skipped.
-                            If Not String.IsNullOrEmpty(AllLinks) Then
+                            If Not String.IsNullOrEmpty(LinkLine) Then
                                 If Not String.IsNullOrEmpty(LastSearchString) Then
-                                    If Not AllLinks.Contains(LastSearchString) Then
+                                    If Not LinkLine.Contains(LastSearchString) Then
                                         Continue While
                                     End If
                                 End If
-                                Invoke(New Action(Sub() BinLinkValuesListBox.Items.Add(AllLinks)))
+                                Invoke(New Action(Sub() BinLinkValuesListBox.Items.Add(LinkLine)))
                             End If
                         End If
                     End If

@@ -466,7 +466,7 @@ Partial Friend Class UCDBLinkForm
     ''' bin dialog and stops the background thread. Exceptions are swallowed so closing is not
     ''' blocked.
     ''' </summary>
-    Private Sub UCDBLinkForm_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.FormClosing
+    Private Sub UCDBLinkForm_FormClosing(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.FormClosing
         'Make sure the Background process ends when this dialog is closed.
         Try
             If Not BinProcess Is Nothing Then

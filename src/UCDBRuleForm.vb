@@ -26,7 +26,7 @@ Partial Class UCDBRuleForm
     ''' <summary>
     ''' Order must match the items of TypeComboBox, since GetRuleType maps by position.
     ''' </summary>
-    Private Rules2() As String = {"TEST_ATTRIBUTE", "GLOBAL_ATTRIBUTE", "OBJECT_ATTRIBUTE", "OBJECT_COVERED", "COVERAGE"}
+    Private RuleTypes() As String = {"TEST_ATTRIBUTE", "GLOBAL_ATTRIBUTE", "OBJECT_ATTRIBUTE", "OBJECT_COVERED", "COVERAGE"}
     Private TestAttrRules() As String = {"IN_NUM_TESTS", "SPECIFIC_TESTS"}
     ''' <summary>
     ''' Parallel to the item order of FillOpComboBox. OpFunc repeats these six and adds the last two
@@ -279,10 +279,10 @@ Partial Class UCDBRuleForm
     End Sub
 
     ''' <summary>
-    ''' Rules2 is indexed by item position in TypeComboBox, so the two must stay in the same order.
+    ''' RuleTypes is indexed by item position in TypeComboBox, so the two must stay in the same order.
     ''' </summary>
     Private Function GetRuleType() As String
-        Return Rules2(TypeComboBox.SelectedIndex)
+        Return RuleTypes(TypeComboBox.SelectedIndex)
 
     End Function
 

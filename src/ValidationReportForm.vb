@@ -77,7 +77,7 @@ Imports Microsoft.Office.Interop
         ErrWarnDataGridView.Item("Number", RowIndex).Value = ErrWarnNumber
         ErrWarnDataGridView.Item("Description", RowIndex).Value = ErrWarnStruct.Msg
         ErrWarnDataGridView.Item("SheetName", RowIndex).Value = ErrWarnStruct.SheetName
-        ' The Row and Column texts are parsed back on double-click by GetRowFormGrid and
+        ' The Row and Column texts are parsed back on double-click by GetRowFromGrid and
         ' GetColumnNum, so their formats must stay readable by those.
         ErrWarnDataGridView.Item("Row", RowIndex).Value = TestplanSupport.GetRowString(ErrWarnStruct.RowNumber)
         ErrWarnDataGridView.Item("Column", RowIndex).Value = TestplanSupport.GetColumnString(ErrWarnStruct.ColumnNumber)
@@ -140,7 +140,7 @@ Imports Microsoft.Office.Interop
         End Try
     End Sub
 
-    Private Function GetRowFormGrid(ByVal CellValue As String) As Integer
+    Private Function GetRowFromGrid(ByVal CellValue As String) As Integer
         Dim CellRowValue As Integer
         Try
 
@@ -218,22 +218,22 @@ Imports Microsoft.Office.Interop
             Dim i As Integer = ErrWarnDataGridView.SelectedRows().Item(0).Index
             Dim SelectedSheetName As String = ErrWarnDataGridView.Item("SheetName", i).Value
             Dim CellValue As String = ErrWarnDataGridView.Item("Row", i).Value
-            Dim SelectRow As Integer = GetRowFormGrid(CellValue)
+            Dim SelectRow As Integer = GetRowFromGrid(CellValue)
             CellValue = ErrWarnDataGridView.Item("Column", i).Value
-            Dim SelctColum As Integer = TestplanSupport.GetColumnNum(CellValue)
+            Dim SelectColumn As Integer = TestplanSupport.GetColumnNum(CellValue)
             ' Entries without a sheet name, or naming a sheet no longer in the workbook, are
             ' ignored.
             If SelectedSheetName <> Nothing And ExcelObjectsHandlers.SheetExists(SelectedSheetName) Then
                 ExcelObjectsHandlers.SelectSheet(SelectedSheetName)
                 ' A positive row and column select a cell; only one of them selects a whole row or
                 ' column; otherwise only the sheet is activated.
-                If SelectRow > 0 And SelctColum > 0 Then
-                    ExcelObjectsHandlers.SelectCell(SelectedSheetName, SelectRow, SelctColum)
-                ElseIf SelectRow > 0 And SelctColum < 0 Then
+                If SelectRow > 0 And SelectColumn > 0 Then
+                    ExcelObjectsHandlers.SelectCell(SelectedSheetName, SelectRow, SelectColumn)
+                ElseIf SelectRow > 0 And SelectColumn < 0 Then
                     ExcelObjectsHandlers.SelectRow(SelectedSheetName, SelectRow)
 
-                ElseIf SelctColum > 0 And SelectRow < 0 Then
-                    ExcelObjectsHandlers.SelectColumn(SelectedSheetName, SelctColum)
+                ElseIf SelectColumn > 0 And SelectRow < 0 Then
+                    ExcelObjectsHandlers.SelectColumn(SelectedSheetName, SelectColumn)
                 End If
             End If
         Catch ex As Exception
