@@ -317,9 +317,9 @@ Cleanup:
     ''' </summary>
     Public Sub ValidateTestPlanEvent()
         Try
-            ' Bit 0 of Settings selects the interactive validator. Every other bit is ignored
+            ' INTERACTIVE_VALIDATE selects the interactive validator. Every other bit is ignored
             ' here.
-            If ((Settings And 1) <> 0) Then
+            If ((Settings And SettingsFlag.INTERACTIVE_VALIDATE) <> 0) Then
                 TPValidate.ValidateInterActive(GetActiveSheetName())
             Else
                 TPValidate.ValidateNonInterActive(GetActiveSheetName())

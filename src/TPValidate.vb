@@ -502,12 +502,10 @@ Module TPValidate
         ' Export continues unless the user picks No, which shows the report, or Cancel.
         ValidateBeforeExport = ValidateDialogResult.Cont
         If Log.NumOfErrors <> 0 Or Log.NumOfWarnings <> 0 Then
-            ' OkCancel (1) Or AbortRetryIgnore (2) gives 3, the Yes/No/Cancel button set, which is
-            ' why the answer is tested against Yes and No below.
             Answer = MsgBox("There are Errors/Warnings with the current TestPlan sheet. " & vbNewLine &
                 "If you want to continue exporting to " & ExportFormat & ", press Yes." & vbNewLine &
                 "If you want to view validation results, press No." & vbNewLine &
-                "To abort operation, press Cancel", MsgBoxStyle.OkCancel Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.Information, "Warning")
+                "To abort operation, press Cancel", MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Information, "Warning")
             If Answer = MsgBoxResult.Yes Then
                 ' Do nothing keep on running export
             ElseIf Answer = MsgBoxResult.No Then

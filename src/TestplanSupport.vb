@@ -214,10 +214,10 @@ FTP_Found:
         Dim CurrentXlRange As Microsoft.Office.Interop.Excel.Range
         Dim PrevColor As System.Drawing.Color
 
-        ' Bit 16 of Settings enables autofit and the width of 50 for Description and Link columns.
-        ' Bit 128 enables the alternating column fill.
-        AutoSizeColumn = ((Settings And 16) <> 0)
-        AutoColorTP = ((Settings And 128) <> 0)
+        ' AUTOSIZE_COLUMN enables autofit and the width of 50 for Description and Link columns.
+        ' AUTO_COLOR_TP enables the alternating column fill.
+        AutoSizeColumn = ((Settings And SettingsFlag.AUTOSIZE_COLUMN) <> 0)
+        AutoColorTP = ((Settings And SettingsFlag.AUTO_COLOR_TP) <> 0)
 
         StartColLetter = GetColumnString(TPStartColumn)
         EndColLetter = GetColumnString(TPLastColumn)
@@ -249,7 +249,7 @@ FTP_Found:
             ColLetter = GetColumnString(idx)
             ' PrevColor advances only when a column is filled, so filled columns go ColorOne,
             ' ColorTwo, ColorOne and so on. CheckAutoColorSettings = False forces the fill
-            ' regardless of bit 128.
+            ' regardless of AUTO_COLOR_TP.
             If AutoColorTP Or (Not CheckAutoColorSettings) Then
                 CurrentXlRange = GetRange(SheetName, ColLetter & TPStartRow & ":" & ColLetter & TPLastRow)
 

@@ -783,7 +783,7 @@ Partial Friend Class UCDBLinkForm
             End If
             RuleDialog.Show()
         Catch ex As Exception
-            ExceptionHandler.HandleException(ex, GetErrorMsg(ErrorMsgEnum.fatal_error, CStr(40)))
+            ExceptionHandler.HandleException(ex, GetErrorMsg(ErrorMsgEnum.fatal_error, CStr(ErrorMsgEnum.link_dialog_exception)))
         End Try
     End Sub
 
