@@ -458,7 +458,6 @@ Module EditorSupport
         Dim SectionLevel As Integer
         Dim CurSectionLoc As SecLoc
         Dim PrevSectionLoc As SecLoc
-        Dim CopyWithoutRecordingUndo As Boolean = True
         ' The column letters of the plan's first and last columns, e.g. "B" and "AC".
         Dim SectionStartColHeader As String = TestplanSupport.GetColumnString(AddInGlobalVariables.TPStartColumn)
         Dim SectionEndColHeader As String = TestplanSupport.GetColumnString(AddInGlobalVariables.TPLastColumn)
@@ -498,8 +497,7 @@ Module EditorSupport
         UpdateSwapedSectionNumber(SheetName, CurSectionLoc, PrevSectionNum, SectionLevel)
 
         'use paste ubove in the hope that it nat copy the whole section
-        If (Not (CopyWithoutRecordingUndo And
-            ExcelObjectsHandlers.CopyRange(SheetName, SectionStartColHeader & PrevSectionLoc.SecStart & ":" & SectionEndColHeader & PrevSectionLoc.SecEnd) And
+        If (Not (ExcelObjectsHandlers.CopyRange(SheetName, SectionStartColHeader & PrevSectionLoc.SecStart & ":" & SectionEndColHeader & PrevSectionLoc.SecEnd) And
             ExcelObjectsHandlers.PasteRange(SheetName, AddInGlobalVariables.TPLastRow + 1, AddInGlobalVariables.TPStartColumn) And
             ExcelObjectsHandlers.CopyRange(SheetName, SectionStartColHeader & CurSectionLoc.SecStart & ":" & SectionEndColHeader & CurSectionLoc.SecEnd) And
             ExcelObjectsHandlers.PasteRange(SheetName, PrevSectionLoc.SecStart, AddInGlobalVariables.TPStartColumn) And

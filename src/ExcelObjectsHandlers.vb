@@ -363,7 +363,7 @@ Friend Module ExcelObjectsHandlers
             If Not ValidRowOrColumnLoc(newColumnLoc) Then Return False
 
             If SheetName <> Nothing Then
-                ExcelApplication.Sheets(SheetName).Columns(CStr(newColumnLetters) & ":" & CStr(newColumnLetters)).EntireColumn.Insert()
+                ExcelApplication.Sheets(SheetName).Columns(newColumnLetters & ":" & newColumnLetters).EntireColumn.Insert()
             Else
                 Return False
             End If
@@ -895,8 +895,8 @@ Friend Module ExcelObjectsHandlers
         Try
             SetUSCultureInfo()
             ' ToOle yields the BGR integer Excel expects. For example, Color.Red (255,0,0) gives
-            ' 255 and Color.Blue gives 16711680. The string round trip parses under en-US.
-            TargetRange.Interior.color = Int32.Parse(CType(ColorTranslator.ToOle(NewColor), String))
+            ' 255 and Color.Blue gives 16711680.
+            TargetRange.Interior.color = ColorTranslator.ToOle(NewColor)
         Catch ex As Exception
             HandleException( ex, Nothing )
             Exit Sub

@@ -75,8 +75,6 @@ Module ImportTP
             Next
             If AllEqual Then
                 GetTypeCellValue = FirstType
-            Else
-                GetTypeCellValue = GetTypeCellValue
             End If
         End If
 

@@ -134,12 +134,10 @@ Partial Friend Class ImportTPForm
     End Sub
 
     Private Sub TPNameTextBox_TextChanged(sender As Object, e As EventArgs) Handles TPNameTextBox.TextChanged
-        Dim TPNameLenInt As Integer
-        TPNameLenInt = TPNameTextBox.Text.Length
         ' A name longer than MaximumSheetNameLen disables OK, and a name exactly at the limit is
         ' accepted. The check runs on every edit, so the button is enabled again as soon as the
         ' name is shortened. An empty name passes here and is rejected only when OK is clicked.
-        If TPNameLenInt > AddInGlobalVariables.MaximumSheetNameLen Then
+        If TPNameTextBox.Text.Length > AddInGlobalVariables.MaximumSheetNameLen Then
             ReportError(MsgErrorHandler.GetErrorMsg(MsgErrorHandler.ErrorMsgEnum.testplan_name_exceeds_MximumSheetNameLen_characters))
             OkButton.Enabled = False
         Else

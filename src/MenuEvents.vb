@@ -341,8 +341,7 @@ Cleanup:
                 ' with its type.
                 System.Diagnostics.Process.Start(HelpFilePath)
             Else
-                Dim args As String = "Could not locate help files."
-                MsgBox(args, MsgBoxStyle.Information, "Error")
+                MsgBox("Could not locate help files.", MsgBoxStyle.Information, "Error")
             End If
         Catch ex As Exception
             ExceptionHandler.HandleException(ex, Nothing)

@@ -163,11 +163,9 @@ Module MenuSupport
     ''' <remarks></remarks>
     Public Function CountCharacter(ByVal SearchStr As String, ByVal ch As Char) As Integer
         Dim CharCnt As Integer = 0
-        Dim StrLen As Integer = SearchStr.Length
         Dim currentCh As Char
         '  Iterate through the character count
         For Each currentCh In SearchStr
-            Dim ChN As UInt16 = Convert.ToUInt16(currentCh)
             If (currentCh = ch) Then
                 CharCnt += 1
             End If
@@ -244,7 +242,6 @@ Module MenuSupport
     Public Sub RunShellCommand(ByVal CommandLine As String, ByVal WorkingDirectory As String, Optional ByVal RedirectOutputFile As String = Nothing)
         Dim Cmdbat As String
         Dim writer As System.IO.StreamWriter
-        Dim ProcId As Integer
         Try
 
             ' Create a temporary batch file that holds the command/s to run.
@@ -265,7 +262,7 @@ Module MenuSupport
             writer.Close()
 
             ' the batch file has all the necessary instructions, run it
-            ProcId = Shell(Cmdbat, AppWinStyle.MinimizedNoFocus, True)
+            Shell(Cmdbat, AppWinStyle.MinimizedNoFocus, True)
             ' this file has now purpose and can be deleted
             System.IO.File.Delete(Cmdbat)
         Catch ex As Exception

@@ -116,18 +116,12 @@ Module TPValidate
         Dim LinkValues() As String
         Dim TypeValues() As String
         Dim RowInd As Long
-        ' Statics keep the link record from the first tab for every later tab; only the first tab
-        ' reads it.
-        Static LinkDirectory As String
-        Static ShowUCDBDateDelete As Boolean
 
         ' There is only one file - all need to be from the same file
         If FirstTab Then
             Dim URecord As New UCDBLinkRecord
             URecord.GetUCDBLinkRecord(Log.TestPlanName)
             Log.UCDBFilePath = URecord.UCDBFilePath
-            LinkDirectory = URecord.LinkDirectory
-            ShowUCDBDateDelete = False
         End If
 
         LinkColNum = FindColumnNumber(SheetName, "Link", TPStartRow)

@@ -675,12 +675,10 @@ FTP_Found:
     ''' </summary>
     Function GetLevelPreFix(ByVal Section As String, ByVal Level As Integer) As String
         Dim LevelsFound As Integer
-        Dim CharCount As Integer
         Dim idx As Integer
         Dim LocFound As Boolean
 
         LevelsFound = 0
-        CharCount = 0
         For idx = 1 To Len(Section)
 
             If Mid(Section, idx, 1) = "." Then
@@ -690,9 +688,6 @@ FTP_Found:
                     Exit For
 
                 End If
-
-            Else
-                CharCount = CharCount + 1
 
             End If
 
