@@ -469,11 +469,7 @@ Partial Friend Class UCDBLinkForm
     Private Sub UCDBLinkForm_FormClosing(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.FormClosing
         'Make sure the Background process ends when this dialog is closed.
         Try
-            If Not BinProcess Is Nothing Then
-                ' A tool that has already exited has no input left to write to.
-                If Not BinProcess.HasExited Then BinProcess.StandardInput.WriteLine("exit")
-                BinProcess.Dispose()
-            End If
+            If Not BinProcess Is Nothing Then EndBinProcess()
 
             If Not BinDialog Is Nothing Then
                 BinDialog.Close()
@@ -641,6 +637,16 @@ Partial Friend Class UCDBLinkForm
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Tells a running tool to exit, then lets it go, so the next Show Bins starts a new one. A
+    ''' tool that has already exited has no input left to write to.
+    ''' </summary>
+    Private Sub EndBinProcess()
+        If Not BinProcess.HasExited Then BinProcess.StandardInput.WriteLine("exit")
+        BinProcess.Dispose()
+        BinProcess = Nothing
+    End Sub
+
     Private Sub ShowBinsButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ShowBinsButton.Click
         Dim SelectedType As String
         Dim BinPath As String
@@ -678,11 +684,7 @@ Partial Friend Class UCDBLinkForm
             ' process while the plan's UCDB file stays the same; for another file it is told to
             ' exit and a new one is started.
             Dim BinArguments As String = "-bins" + " -output " + """" + BinPath + """" + " " + """" + UCDBLinkData.UCDBFilePath + """"
-            If BinProcess IsNot Nothing AndAlso BinProcess.StartInfo.Arguments <> BinArguments Then
-                If Not BinProcess.HasExited Then BinProcess.StandardInput.WriteLine("exit")
-                BinProcess.Dispose()
-                BinProcess = Nothing
-            End If
+            If BinProcess IsNot Nothing AndAlso BinProcess.StartInfo.Arguments <> BinArguments Then EndBinProcess()
             If BinProcess Is Nothing Then
                 BinProcess = New Process
                 BinProcess.StartInfo.FileName = AddInGlobalVariables.ucdbDataPath
@@ -749,10 +751,7 @@ Partial Friend Class UCDBLinkForm
                 UpdateStatusStripLabel("Failed to extract bin links From UCDB file.")
                 ' A process that is still running is kept for the next click. One that has exited
                 ' is disposed and cleared so the next click starts a new one.
-                If BinProcess.HasExited Then
-                    BinProcess.Dispose()
-                    BinProcess = Nothing
-                End If
+                If BinProcess.HasExited Then EndBinProcess()
             End If
         Catch ex As Exception
             ExceptionHandler.HandleException(ex, GetErrorMsg(ErrorMsgEnum.link_dialog_exception))
